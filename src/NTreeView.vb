@@ -1,0 +1,114 @@
+Imports System.Runtime.InteropServices
+
+Friend Class NTreeView
+    Inherits System.Windows.Forms.TreeView
+    Public Structure Point
+        Public x As Integer
+        Public y As Integer
+    End Structure
+
+    <DllImport("coredll.dll", SetLastError:=True)> _
+    Public Shared Function GetMouseMovePoints(ByRef pt As Point, _
+         ByVal ct As Short, ByRef ct2 As Short) As Boolean
+    End Function
+
+    <DllImport("coredll.dll", SetLastError:=True)> _
+    Public Shared Function GetDeviceCaps(ByVal hDC As IntPtr, _
+         ByVal nIndex As Short) As Short
+    End Function
+
+    <DllImport("coredll.dll")> _
+    Public Shared Function GetDC(ByVal hWnd As Integer) As IntPtr
+    End Function
+
+    <DllImport("coredll.dll")> _
+    Public Shared Function ReleaseDC(ByVal hWnd As Integer, _
+         ByVal hDC As IntPtr) As Short
+    End Function
+
+    <DllImport("coredll.dll", SetLastError:=True)> _
+    Public Shared Function ScreenToClient(ByVal hWnd As IntPtr, _
+         ByRef pt As Point) As Integer
+    End Function
+
+    Private Const HORZSIZE As Integer = 4, VERTSIZE As Integer = 6
+    Private Const HORZRES As Integer = 8, VERTRES As Integer = 10
+
+    Public Class HitTestInfo
+        Public X As Integer
+        Public Y As Integer
+        Public flags As Short
+        Public hItem As IntPtr
+    End Class
+
+    Public Sub ClickNode(ByVal X As Int32, ByVal Y As Int32)
+        ' OnMouseDown hit-tests the last stylus point, not e, so X and Y reach only the MouseDown
+        ' handlers.
+        Dim mouseClick As New System.Windows.Forms.MouseEventArgs(System.Windows.Forms.MouseButtons.Right, 1, X, Y, 0)
+        Me.OnMouseDown(mouseClick)
+    End Sub
+
+    Protected Overrides Sub OnMouseDown(ByVal e As System.Windows.Forms.MouseEventArgs)
+        MyBase.OnMouseDown(e)
+        Const TVM_HITTEST As Integer = &H1111
+        Const TVM_SELECTITEM As Integer = &H110B
+        Const TVHT_ONITEM As Int32 = 64 + 4 + 2
+        Const TVGN_CARET As Int32 = &H9
+        Dim pointCount As Short
+        Dim hitInfo As New HitTestInfo
+        Dim pt As New Point
+        pt = Nothing
+        Dim hitTestItem As IntPtr
+        Dim hdc As IntPtr
+        hdc = Nothing
+        ' The raw stylus point is rescaled below before ScreenToClient treats it as screen pixels.
+        GetMouseMovePoints(pt, 1, pointCount)
+        Dim wasCaptured As Boolean = Me.Capture
+        ' Briefly taking capture makes GetCapture return this control's window handle; the
+        ' previous capture state is restored next.
+        Me.Capture = True
+        Dim hwnd As IntPtr = OpenNETCF.WinAPI.Win32Window.GetCapture()
+        Me.Capture = wasCaptured
+        hdc = GetDC(0)
+        Dim horzMillimeters As Integer = _
+             GetDeviceCaps(hdc, HORZSIZE)
+        Dim horzPixels As Integer = _
+             GetDeviceCaps(hdc, HORZRES)
+        ' For example, 240 pixels over 50 mm gives 240 / (50 * 145 / 10) = 240 / 725 ≈ 0.33.
+        Dim horzScale As Double = _
+             horzPixels / (horzMillimeters * 145 / 10)
+        Dim vertMillimeters As Integer = _
+             GetDeviceCaps(hdc, VERTSIZE)
+        Dim vertPixels As Integer = _
+             GetDeviceCaps(hdc, VERTRES)
+        Dim vertScale As Double = _
+             vertPixels / (vertMillimeters * 2125 / 100)
+        ' Release the screen DC as soon as the metrics are read.
+        ReleaseDC(0, hdc)
+        Dim locFlags As UInt32 = Convert.ToUInt32(TVM_HITTEST)
+        Dim message As UInt32 = Convert.ToUInt32(TVM_SELECTITEM)
+        pt.x = CInt(pt.x * horzScale)
+        pt.y = CInt(pt.y * vertScale)
+        ScreenToClient(hwnd, pt)
+        hitInfo.X = pt.x
+        hitInfo.Y = pt.y
+        hitInfo.flags = 0
+        ' Zero-filled block sized to the marshaled HitTestInfo; the tree view writes the hit flags
+        ' back into it.
+        Dim hwndTest As IntPtr = OpenNETCF.WinAPI.Core.LocalAlloc(Convert.ToUInt32(&H40), Convert.ToUInt32(Marshal.SizeOf(GetType(HitTestInfo))))
+        Marshal.StructureToPtr(hitInfo, hwndTest, False)
+        hitTestItem = OpenNETCF.WinAPI.Win32Window.SendMessage(hwnd, locFlags, 0, _
+             hwndTest)
+        If hwndTest.ToInt32 <> 0 Then
+            Dim outStruct As New HitTestInfo
+            Marshal.PtrToStructure(hwndTest, outStruct)
+            ' Selects only when the tap is on an item's icon, label or state image; other hits
+            ' leave the selection unchanged.
+            If (outStruct.flags And TVHT_ONITEM) > 0 Then
+                OpenNETCF.WinAPI.Win32Window.SendMessage(hwnd, message, _
+                   TVGN_CARET, hitTestItem)
+            End If
+        End If
+    End Sub
+
+End Class
