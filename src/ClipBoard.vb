@@ -8,9 +8,6 @@ Public Class ClipBoard
 
     ' API Declarations
 
-    Private Declare Function LocalAlloc Lib "Coredll" (ByVal wFlags As Short, ByVal bytes As Integer) As Integer
-    Private Declare Function wcscpy Lib "Coredll" (ByVal lpString1 As Integer, ByRef lpString2 As String) As Integer
-    Private Declare Function wcsncpy Lib "Coredll" (ByRef lpString2 As String, ByVal p1 As Integer, ByVal length As Short) As Integer
 
     Private Const CF_TEXT As Integer = 1
     Private Const CF_UNICODETEXT As Integer = 13
@@ -22,11 +19,6 @@ Public Class ClipBoard
     Private Const LPTR As Integer = &H40
     Private Const MAXSIZE As Integer = 2048
 
-    Private Declare Function OpenClipboard Lib "Coredll" (ByVal hWnd As Integer) As Integer
-    Private Declare Function EmptyClipboard Lib "Coredll" () As Integer
-    Private Declare Function CloseClipboard Lib "Coredll" () As Integer
-    Private Declare Function SetClipboardData Lib "Coredll" (ByVal uFmt As Short, ByVal hMem As Integer) As Integer
-    Private Declare Function GetClipboardData Lib "Coredll" (ByVal uFmt As Short) As Integer
 
 
     Private WithEvents ctrl As TextBox

@@ -103,7 +103,7 @@ Module Globals
         Dim sApplicationPataghName As String
         ' The data and settings files are kept in the same folder as the running executable, not
         ' in a fixed folder.
-        sApplicationPataghName = Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase)
+        sApplicationPataghName = Path.GetDirectoryName(New Uri(System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase).LocalPath)
         ' Example: with the executable in \Program Files\PocketRx, the data file is \Program
         ' Files\PocketRx\data.prx.
         gFileName = sApplicationPataghName + "\data.prx"

@@ -7,30 +7,6 @@ Friend Class NTreeView
         Public y As Integer
     End Structure
 
-    <DllImport("coredll.dll", SetLastError:=True)> _
-    Public Shared Function GetMouseMovePoints(ByRef pt As Point, _
-         ByVal ct As Short, ByRef ct2 As Short) As Boolean
-    End Function
-
-    <DllImport("coredll.dll", SetLastError:=True)> _
-    Public Shared Function GetDeviceCaps(ByVal hDC As IntPtr, _
-         ByVal nIndex As Short) As Short
-    End Function
-
-    <DllImport("coredll.dll")> _
-    Public Shared Function GetDC(ByVal hWnd As Integer) As IntPtr
-    End Function
-
-    <DllImport("coredll.dll")> _
-    Public Shared Function ReleaseDC(ByVal hWnd As Integer, _
-         ByVal hDC As IntPtr) As Short
-    End Function
-
-    <DllImport("coredll.dll", SetLastError:=True)> _
-    Public Shared Function ScreenToClient(ByVal hWnd As IntPtr, _
-         ByRef pt As Point) As Integer
-    End Function
-
     Private Const HORZSIZE As Integer = 4, VERTSIZE As Integer = 6
     Private Const HORZRES As Integer = 8, VERTRES As Integer = 10
 

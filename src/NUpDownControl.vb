@@ -94,9 +94,9 @@ Public Class NUpDownControl
             m_Graphics.DrawString(Me.Text, Font, m_BrushDisabled, 4, (Height - StrSizePaint.Height) / 2)
         End If
         'Draw Rectangle Button Border on
-        m_Graphics.DrawRectangle(m_PenFrame, Width - 13, 0, 12, Height / 2 - 1)
+        m_Graphics.DrawRectangle(m_PenFrame, Width - 13, 0, 12, Height \ 2 - 1)
         'Draw Rectangle Button Border down
-        m_Graphics.DrawRectangle(m_PenFrame, Width - 13, Height / 2, 12, Height / 2)
+        m_Graphics.DrawRectangle(m_PenFrame, Width - 13, Height \ 2, 12, Height \ 2)
         'fill Arrow Up
         m_Graphics.FillPolygon(m_BrushFrame, ArrPtsLeft)
         'FillArrow Down
