@@ -72,6 +72,7 @@ Public Class DoctorInfo
     End Sub
 
     Private Sub DoctorInfo_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        modDialog.DockTabsAndToolBar(TabControl1, ToolBar1)
         Dim bDone As Boolean = False
         oUndo = gClipBoard
         PositionFrame1Fields()

@@ -185,6 +185,7 @@ Public Class InsuranceInfo
 #End Region ' DatePickers
 
     Private Sub InsuranceInfo_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        modDialog.DockTabsAndToolBar(TabControl1, ToolBar1)
         ' gClipBoard is shared with other forms. It is held WithEvents so its undo state can drive
         ' the Undo button.
         oUndo = gClipBoard

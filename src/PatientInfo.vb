@@ -88,9 +88,11 @@ Public Class PatientInfo
     End Sub
 
     Private Sub PatientInfo_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        modDialog.DockTabsAndToolBar(TabControl1, ToolBar1)
         ' Attaches this form to the shared clipboard helper so undo status changes can enable the
         ' toolbar button.
         oUndo = gClipBoard
+        oCmbInput = oCmbInput1
         TabControl1.Size = Me.ClientSize
         PositionFrame1Fields()
         SetupStatusBar()

@@ -60,6 +60,7 @@ Public Class PharmacyInfo
     End Sub
 
     Private Sub PharmacyInfo_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        modDialog.DockTabsAndToolBar(TabControl1, ToolBar1)
 
         oUndo = gClipBoard
         PositionFrame1Fields()

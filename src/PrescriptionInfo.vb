@@ -110,7 +110,7 @@ Partial Public Class PrescriptionInfo
         InitializeDatePickers()
 
         'Add any initialization after the InitializeComponent() call
-
+        modDialog.DockTabsAndToolBar(TabControl1, ToolBar1)
     End Sub
 
     'Form overrides dispose to clean up the component list.

@@ -218,7 +218,8 @@ Module modDialog
             labelControl.Text = aDatePicker.Text
             bRisingEdge = True
         End If
-        If bRisingEdge Then
+        ' Before the first edit there is no label to show again.
+        If bRisingEdge And Not labelControl Is Nothing Then
             labelControl.Visible = True
             lineControl.Visible = True
         End If
@@ -238,6 +239,10 @@ Module modDialog
     ByVal fieldVerticalPosition As Integer, ByVal verticalAdder As Integer, ByVal fieldHorizontalPosition As _
     Integer, ByVal fieldLeftAdder As Integer, ByVal fieldWidthPercent As Integer)
 
+        If TypeOf field Is Label Then
+            RemoveHandler field.MouseUp, AddressOf ForwardMouseUp
+            AddHandler field.MouseUp, AddressOf ForwardMouseUp
+        End If
         If fieldType = "d" Then
             'the dropdowns, textboxes, and appointment burst buttons
             field.Bounds = New Rectangle(83 + (fieldHorizontalPosition - 1) _
@@ -269,6 +274,26 @@ Module modDialog
             field.Width = CInt(136 * fieldWidthPercent / 100) - ((fieldHorizontalPosition - 1) * 7)
         End If
 
+    End Sub
+
+    ''' <summary>
+    ''' On the device the tabs sit at the foot of the screen with the toolbar in the menu bar below
+    ''' them; on the desktop the toolbar is docked at the foot of the form and the tabs fill the rest.
+    ''' </summary>
+    Sub DockTabsAndToolBar(ByVal tabs As TabControl, ByVal bar As ToolBar)
+        bar.Dock = DockStyle.Bottom
+        tabs.Alignment = TabAlignment.Bottom
+        tabs.Dock = DockStyle.Fill
+    End Sub
+
+    ''' <summary>
+    ''' A tap on a field's label reaches its frame's MouseUp on the device; on the desktop the label
+    ''' gets it, so it is handed on to the frame, in the frame's coordinates.
+    ''' </summary>
+    Private Sub ForwardMouseUp(ByVal sender As Object, ByVal e As MouseEventArgs)
+        Dim field As Control = sender
+        GetType(Control).GetMethod("OnMouseUp", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(field.Parent, _
+            New Object() {New MouseEventArgs(e.Button, e.Clicks, e.X + field.Left, e.Y + field.Top, e.Delta)})
     End Sub
 
     ''' <summary>
