@@ -92,7 +92,6 @@ Public Class PatientInfo
         ' Attaches this form to the shared clipboard helper so undo status changes can enable the
         ' toolbar button.
         oUndo = gClipBoard
-        oCmbInput = oCmbInput1
         TabControl1.Size = Me.ClientSize
         PositionFrame1Fields()
         SetupStatusBar()
