@@ -10,6 +10,7 @@ Friend Class NTreeView
     Private Const HORZSIZE As Integer = 4, VERTSIZE As Integer = 6
     Private Const HORZRES As Integer = 8, VERTRES As Integer = 10
 
+    <StructLayout(LayoutKind.Sequential)> _
     Public Class HitTestInfo
         Public X As Integer
         Public Y As Integer
