@@ -547,6 +547,8 @@ Public Class DoctorInfo
         End If
     End Sub
     Private Sub lblName_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles lblName.GotFocus
+        ' lblName_TextChanged renames the records that still carry this name.
+        oldValue = lblName.Text
         PositionEditControl(editBox, lblName, lnName)
     End Sub
     Private Sub lblAddress_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles lblAddress.TextChanged

@@ -584,6 +584,8 @@ Public Class PatientInfo
     End Sub
 
     Private Sub lblName_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles lblName.GotFocus
+        ' lblName_TextChanged renames the records that still carry this name.
+        oldValue = lblName.Text
         modDialog.PositionEditControl(Me.editBox, Me.lblName, Me.lnName)
     End Sub
 

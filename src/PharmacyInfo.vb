@@ -486,6 +486,8 @@ Public Class PharmacyInfo
     End Sub
 
     Private Sub lblName_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles lblName.GotFocus
+        ' lblName_TextChanged renames the records that still carry this name.
+        oldValue = lblName.Text
         modDialog.PositionEditControl(editBox, lblName, lnName)
     End Sub
 

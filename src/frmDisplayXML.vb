@@ -175,7 +175,7 @@ Public Class frmDisplayXML
     End Sub
 
     Private Sub tvDuplicateNode(ByVal NodeParentType As String, ByVal NodeType As String, ByVal NodeIcon As Integer, _
-                                    ByVal fileName As String, ByRef oXML As XmlDocument, ByRef oTreeNode As TreeNode)
+                                    ByVal fileName As String, ByRef oXML As XmlDocument, ByVal oTreeNode As TreeNode)
         Dim newNode As New TreeNode
         Dim lIndex As String, tvText As String
 

@@ -3,18 +3,23 @@ Imports System.Reflection
 
 ''' <summary>
 ''' Starts the program as Startup.Main does, on a fresh copy of the shipped settings and data, a
-''' fresh registry (a first start) and an empty calendar, in the program's folder.
+''' fresh registry (a first start) and an empty calendar, in the program's folder; and works its
+''' forms as a user does.
 ''' </summary>
 Module Program
     Public ReadOnly Folder As String = AppDomain.CurrentDomain.BaseDirectory
-    Private ReadOnly Shipped As String = Path.Combine(Folder, "shipped")
+    Public Messages As New List(Of String)
 
     Public Function Start() As frmDisplayXML
+        For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray()
+            If Not f Is MainForm Then f.Dispose()
+        Next
         If MainForm IsNot Nothing Then MainForm.Dispose()
-        File.Copy(Path.Combine(Shipped, "settings.prx"), Path.Combine(Folder, "settings.prx"), True)
-        File.Copy(Path.Combine(Shipped, "data.prx"), Path.Combine(Folder, "data.prx"), True)
+        File.Copy(Path.Combine(Folder, "shipped", "settings.prx"), Path.Combine(Folder, "settings.prx"), True)
+        File.Copy(Path.Combine(Folder, "shipped", "data.prx"), Path.Combine(Folder, "data.prx"), True)
         File.Delete(Path.Combine(Folder, "registry.xml"))
         File.Delete(Path.Combine(Folder, "calendar.xml"))
+        Messages.Clear()
         MainForm = New frmDisplayXML
         gClipBoard = New ClipBoard
         MainForm.Show()
@@ -22,15 +27,45 @@ Module Program
         Return MainForm
     End Function
 
-    ''' <summary>Calls a form's own (private) event handler.</summary>
-    Public Sub Raise(ByVal target As Object, ByVal handler As String, ParamArray args() As Object)
-        target.GetType().GetMethod(handler, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).Invoke(target, args)
+    ''' <summary>Calls a form's own (private) member.</summary>
+    Public Function Raise(ByVal target As Object, ByVal member As String, ParamArray args() As Object) As Object
+        Return target.GetType().GetMethod(member, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).Invoke(target, args)
+    End Function
+
+    ''' <summary>A click on a control, inside it.</summary>
+    Public Sub Click(ByVal target As Control)
+        Raise(target, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 3, 3, 0))
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>Answers the next message box with this button and keeps its text in Messages.</summary>
+    Public Sub Answer(ByVal button As DialogResult)
+        Dim t As New Timer With {.Interval = 50}
+        AddHandler t.Tick, Sub()
+                               For Each f As Form In Application.OpenForms
+                                   If f.GetType().Name = "MessageBoxForm" Then
+                                       t.Stop()
+                                       Messages.Add(CStr(f.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(f)))
+                                       f.DialogResult = button
+                                       Return
+                                   End If
+                               Next
+                           End Sub
+        t.Start()
     End Sub
 
     ''' <summary>The saved data file, read back from disk.</summary>
-    Public Function SavedData() As Xml.XmlDocument
+    Public Function Saved(Optional ByVal name As String = "data.prx") As Xml.XmlDocument
         Dim doc As New Xml.XmlDocument
-        doc.Load(Path.Combine(Folder, "data.prx"))
+        doc.Load(Path.Combine(Folder, name))
         Return doc
+    End Function
+
+    Public Function OpenForm(Of T As Form)() As T
+        Return Application.OpenForms.OfType(Of T).Last()
+    End Function
+
+    Public Function Category(ByVal name As String) As TreeNode
+        Return MainForm.TreeViewCtl1.Nodes(0).Nodes.Cast(Of TreeNode).First(Function(n) n.Text = name)
     End Function
 End Module
