@@ -62,6 +62,7 @@ Public Class DoctorInfo
 
         'This call is required by the Windows Form Designer.
         InitializeComponent()
+        modDialog.DockTabsAndToolBar(TabControl1, ToolBar1)
 
         'Instantiate & position line controls
         InitializeLines()
@@ -72,7 +73,6 @@ Public Class DoctorInfo
     End Sub
 
     Private Sub DoctorInfo_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        modDialog.DockTabsAndToolBar(TabControl1, ToolBar1)
         Dim bDone As Boolean = False
         oUndo = gClipBoard
         PositionFrame1Fields()

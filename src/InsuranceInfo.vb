@@ -26,6 +26,7 @@ Public Class InsuranceInfo
 
         REM This call is required by the Windows Form Designer.
         InitializeComponent()
+        modDialog.DockTabsAndToolBar(TabControl1, ToolBar1)
 
         REM Add any initialization after the InitializeComponent() call
 
@@ -185,7 +186,6 @@ Public Class InsuranceInfo
 #End Region ' DatePickers
 
     Private Sub InsuranceInfo_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        modDialog.DockTabsAndToolBar(TabControl1, ToolBar1)
         ' gClipBoard is shared with other forms. It is held WithEvents so its undo state can drive
         ' the Undo button.
         oUndo = gClipBoard

@@ -45,6 +45,7 @@ Public Class PatientInfo
         ' This call is required by the Windows Form Designer.
         populatingForm = True
         InitializeComponent()
+        modDialog.DockTabsAndToolBar(TabControl1, ToolBar1)
 
         ' Add any initialization after the InitializeComponent() call
         InitializeLines()
@@ -88,7 +89,6 @@ Public Class PatientInfo
     End Sub
 
     Private Sub PatientInfo_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        modDialog.DockTabsAndToolBar(TabControl1, ToolBar1)
         ' Attaches this form to the shared clipboard helper so undo status changes can enable the
         ' toolbar button.
         oUndo = gClipBoard

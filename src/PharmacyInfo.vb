@@ -5,6 +5,7 @@ Public Class PharmacyInfo
 
         'This call is required by the Windows Form Designer.
         InitializeComponent()
+        modDialog.DockTabsAndToolBar(TabControl1, ToolBar1)
         ' This must follow InitializeComponent because the lines are parented to Frame1 and
         ' StatBarFrame.
         InitializeLines()
@@ -60,7 +61,6 @@ Public Class PharmacyInfo
     End Sub
 
     Private Sub PharmacyInfo_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        modDialog.DockTabsAndToolBar(TabControl1, ToolBar1)
 
         oUndo = gClipBoard
         PositionFrame1Fields()

@@ -279,16 +279,15 @@ Module modDialog
     ''' <summary>
     ''' On the device the tabs sit at the foot of the screen with the toolbar in the menu bar below
     ''' them; on the desktop the toolbar is docked at the foot of the form and the tabs fill the rest.
-    ''' As on the device, no tab is selected until the form selects the first, which raises
-    ''' SelectedIndexChanged and so shows the first tab's frame.
+    ''' The device also raises SelectedIndexChanged when a form first selects its tab, even the tab
+    ''' already selected; here that event is raised once the form has loaded.
     ''' </summary>
     Sub DockTabsAndToolBar(ByVal tabs As TabControl, ByVal bar As ToolBar)
         bar.Dock = DockStyle.Bottom
         tabs.Alignment = TabAlignment.Bottom
         tabs.Dock = DockStyle.Fill
-        tabs.SelectedIndex = -1
-        ' Mono raises SelectedIndexChanged only on a tab control that has its window already.
-        Dim window As IntPtr = tabs.Handle
+        AddHandler tabs.FindForm().Load, Sub() GetType(TabControl).GetMethod("OnSelectedIndexChanged", _
+            Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(tabs, New Object() {EventArgs.Empty})
     End Sub
 
     ''' <summary>

@@ -1,6 +1,7 @@
 Imports System.Xml
 
 Public Class MainWindowTests
+    Inherits ProgramTest
     <Fact>
     Public Sub NewMenuWritesRecordAndOpensItsForm()
         Dim form As frmDisplayXML = Program.Start()

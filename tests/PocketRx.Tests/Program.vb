@@ -11,10 +11,7 @@ Module Program
     Public Messages As New List(Of String)
 
     Public Function Start() As frmDisplayXML
-        For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray()
-            If Not f Is MainForm Then f.Dispose()
-        Next
-        If MainForm IsNot Nothing Then MainForm.Dispose()
+        CloseAll()
         File.Copy(Path.Combine(Folder, "shipped", "settings.prx"), Path.Combine(Folder, "settings.prx"), True)
         File.Copy(Path.Combine(Folder, "shipped", "data.prx"), Path.Combine(Folder, "data.prx"), True)
         File.Delete(Path.Combine(Folder, "registry.xml"))
@@ -27,14 +24,22 @@ Module Program
         Return MainForm
     End Function
 
+    ''' <summary>Closes every form the last start left open, the main form last.</summary>
+    Public Sub CloseAll()
+        For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray()
+            If Not f Is MainForm Then f.Close() : f.Dispose()
+        Next
+        If MainForm IsNot Nothing AndAlso Not MainForm.IsDisposed Then MainForm.Dispose()
+    End Sub
+
     ''' <summary>Calls a form's own (private) member.</summary>
     Public Function Raise(ByVal target As Object, ByVal member As String, ParamArray args() As Object) As Object
         Return target.GetType().GetMethod(member, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).Invoke(target, args)
     End Function
 
-    ''' <summary>A click on a control, inside it.</summary>
+    ''' <summary>A click in the middle of a control.</summary>
     Public Sub Click(ByVal target As Control)
-        Raise(target, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 3, 3, 0))
+        Raise(target, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, target.Width \ 2, target.Height \ 2, 0))
         Application.DoEvents()
     End Sub
 
@@ -62,10 +67,22 @@ Module Program
     End Function
 
     Public Function OpenForm(Of T As Form)() As T
-        Return Application.OpenForms.OfType(Of T).Last()
+        Dim f As T = Application.OpenForms.OfType(Of T).Last()
+        f.Activate()
+        Application.DoEvents()
+        Return f
     End Function
 
     Public Function Category(ByVal name As String) As TreeNode
         Return MainForm.TreeViewCtl1.Nodes(0).Nodes.Cast(Of TreeNode).First(Function(n) n.Text = name)
     End Function
 End Module
+
+''' <summary>Each test closes the program's forms when it ends.</summary>
+Public MustInherit Class ProgramTest
+    Implements IDisposable
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Program.CloseAll()
+    End Sub
+End Class

@@ -1,4 +1,5 @@
 Public Class StartTests
+    Inherits ProgramTest
     <Fact>
     Public Sub FirstStartShowsTreeAndTrial()
         Dim form As frmDisplayXML = Program.Start()
