@@ -10,11 +10,11 @@ Module Program
     Public ReadOnly Folder As String = AppDomain.CurrentDomain.BaseDirectory
     Public Messages As New List(Of String)
 
-    Public Function Start() As frmDisplayXML
+    Public Function Start(Optional ByVal firstStart As Boolean = True) As frmDisplayXML
         CloseAll()
         File.Copy(Path.Combine(Folder, "shipped", "settings.prx"), Path.Combine(Folder, "settings.prx"), True)
         File.Copy(Path.Combine(Folder, "shipped", "data.prx"), Path.Combine(Folder, "data.prx"), True)
-        File.Delete(Path.Combine(Folder, "registry.xml"))
+        If firstStart Then File.Delete(Path.Combine(Folder, "registry.xml"))
         File.Delete(Path.Combine(Folder, "calendar.xml"))
         Messages.Clear()
         MainForm = New frmDisplayXML
