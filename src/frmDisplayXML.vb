@@ -132,7 +132,7 @@ Public Class frmDisplayXML
 
         If ShowLogo() Then
             logoHeight = 46
-            ImageCtl1.Top = Me.Height - logoHeight
+            ImageCtl1.Top = Me.ClientSize.Height - logoHeight
             ImageCtl1.Left = 0
             ImageCtl1.Visible = True
         Else
@@ -147,7 +147,7 @@ Public Class frmDisplayXML
             logoHeight = logoHeight + lblTrialInfo.Height + (2 * padding)
 
             lblTrialInfo.Text = gTrialInfo
-            lblTrialInfo.Top = Me.Height - logoHeight + padding
+            lblTrialInfo.Top = Me.ClientSize.Height - logoHeight + padding
             lblTrialInfo.Left = 2
             lblTrialInfo.Width = Me.Width - 2
 
@@ -171,7 +171,7 @@ Public Class frmDisplayXML
             lnBtm.Visible = False
         End If
 
-        Me.TreeViewCtl1.Height = Me.Height - logoHeight
+        Me.TreeViewCtl1.Height = Me.ClientSize.Height - logoHeight
     End Sub
 
     Private Sub tvDuplicateNode(ByVal NodeParentType As String, ByVal NodeType As String, ByVal NodeIcon As Integer, _
