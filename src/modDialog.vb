@@ -280,14 +280,22 @@ Module modDialog
     ''' On the device the tabs sit at the foot of the screen with the toolbar in the menu bar below
     ''' them; on the desktop the toolbar is docked at the foot of the form and the tabs fill the rest.
     ''' The device also raises SelectedIndexChanged when a form first selects its tab, even the tab
-    ''' already selected; here that event is raised once the form has loaded.
+    ''' already selected, and Resize when it lays the shown form over the screen; here both are
+    ''' raised once the form has loaded.
     ''' </summary>
     Sub DockTabsAndToolBar(ByVal tabs As TabControl, ByVal bar As ToolBar)
+        Dim form As Form = tabs.FindForm()
         bar.Dock = DockStyle.Bottom
         tabs.Alignment = TabAlignment.Bottom
         tabs.Dock = DockStyle.Fill
-        AddHandler tabs.FindForm().Load, Sub() GetType(TabControl).GetMethod("OnSelectedIndexChanged", _
-            Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(tabs, New Object() {EventArgs.Empty})
+        AddHandler form.Load, Sub()
+                                  CallProtected(tabs, "OnSelectedIndexChanged", EventArgs.Empty)
+                                  CallProtected(form, "OnResize", EventArgs.Empty)
+                              End Sub
+    End Sub
+
+    Private Sub CallProtected(ByVal target As Control, ByVal method As String, ByVal e As EventArgs)
+        target.GetType().GetMethod(method, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(target, New Object() {e})
     End Sub
 
     ''' <summary>
@@ -296,8 +304,7 @@ Module modDialog
     ''' </summary>
     Private Sub ForwardMouseUp(ByVal sender As Object, ByVal e As MouseEventArgs)
         Dim field As Control = sender
-        GetType(Control).GetMethod("OnMouseUp", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(field.Parent, _
-            New Object() {New MouseEventArgs(e.Button, e.Clicks, e.X + field.Left, e.Y + field.Top, e.Delta)})
+        CallProtected(field.Parent, "OnMouseUp", New MouseEventArgs(e.Button, e.Clicks, e.X + field.Left, e.Y + field.Top, e.Delta))
     End Sub
 
     ''' <summary>
