@@ -82,6 +82,11 @@ Public Class RecordFormTests
         policy.oCmbInput1.SelectedIndex = 1
         Click(policy.lblName)
         Assert.Equal("Expired", Record("Policy", 0).GetAttribute("Status"))
+        policy.TabControl1.SelectedIndex = 1
+        Click(policy.lblEmgRoom)
+        policy.editBox2.Text = "$50"
+        Click(policy.lblOfficeCoPay)
+        Assert.Equal("$50", Record("Policy", 0).GetAttribute("Emg_Room"))
         Assert.Equal(CStr(ICON_INDEX_INSURANCE_EXPIRED), Record("Policy", 0).GetAttribute("Image"))
         Assert.Equal(ICON_INDEX_INSURANCE_EXPIRED, form.TreeViewCtl1.SelectedNode.ImageIndex)
         policy.Close()

@@ -39,8 +39,21 @@ Public Class ReminderTests
 
         Raise(rx.ckRemindMe, "OnClick", EventArgs.Empty)
         rx.lblName.Text = "Amoxil"
+        rx.lblPatient.Text = "Ann"
+        rx.Notes.Text = "With food"
+        Dim until As Date = Now.AddSeconds(3)
+        While rx.m_Tmr.Enabled And Now < until
+            Application.DoEvents()
+        End While
         Assert.False(Appointment(oids(0)).ReminderSet)
-        Assert.StartsWith("Take Amoxil:", Appointment(oids(2)).Subject)
+        Assert.Equal("Take Amoxil:  : (Ann)", Appointment(oids(2)).Subject)
+        Assert.Equal("With food", Appointment(oids(1)).Body)
+
+        Program.Answer(DialogResult.OK)
+        Raise(rx.obAlways, "OnClick", EventArgs.Empty)
+        Assert.Equal("Always", CType(Saved().GetElementsByTagName("Prescription")(0), XmlElement).GetAttribute("How_Long_Type"))
+        oids = OidList().Split(","c)
+        Assert.True(Appointment(oids(0)).RecurrencePattern.NoEndDate)
 
         Program.Answer(DialogResult.OK)
         Press(rx, rx.btnCalendarDel)
