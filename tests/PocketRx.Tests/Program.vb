@@ -59,6 +59,14 @@ Module Program
         t.Start()
     End Sub
 
+    ''' <summary>Lets a form's typing-pause timer run until it has stopped (3 seconds at most).</summary>
+    Public Sub WaitForPause(ByVal timer As Timer)
+        Dim until As Date = Now.AddSeconds(3)
+        While timer.Enabled And Now < until
+            Application.DoEvents()
+        End While
+    End Sub
+
     ''' <summary>The saved data file, read back from disk.</summary>
     Public Function Saved(Optional ByVal name As String = "data.prx") As Xml.XmlDocument
         Dim doc As New Xml.XmlDocument

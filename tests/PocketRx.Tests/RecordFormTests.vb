@@ -50,10 +50,7 @@ Public Class RecordFormTests
         patient.TabControl1.SelectedIndex = 3
         patient.Notes.Text = "Sees Dr. Who yearly"
         Assert.Equal("", XMLSupport.GetElementText(Record("Patient", 0), "Notes"))
-        Dim until As Date = Now.AddSeconds(3)
-        While patient.m_Tmr.Enabled And Now < until
-            Application.DoEvents()
-        End While
+        WaitForPause(patient.m_Tmr)
         Assert.Equal("Sees Dr. Who yearly", XMLSupport.GetElementText(Record("Patient", 0), "Notes"))
         patient.Close()
     End Sub

@@ -41,10 +41,7 @@ Public Class ReminderTests
         rx.lblName.Text = "Amoxil"
         rx.lblPatient.Text = "Ann"
         rx.Notes.Text = "With food"
-        Dim until As Date = Now.AddSeconds(3)
-        While rx.m_Tmr.Enabled And Now < until
-            Application.DoEvents()
-        End While
+        WaitForPause(rx.m_Tmr)
         Assert.False(Appointment(oids(0)).ReminderSet)
         Assert.Equal("Take Amoxil:  : (Ann)", Appointment(oids(2)).Subject)
         Assert.Equal("With food", Appointment(oids(1)).Body)
