@@ -90,12 +90,13 @@ Public Class frmDisplayXML
         DisplayXML(gXML)
 
         ' A licence error is treated the same as expiry: gIsExpired is forced on and the
-        ' registration form is shown over the tree.
+        ' registration form is shown in place of the tree, once this form is shown, so that its
+        ' Load can hide this form.
         If gIsTrial And (gIsExpired Or gLicenseError) Then
             'license expired or not valid
             gIsExpired = True
             frmRegistration.MinimizeBox = True
-            frmRegistration.Show()
+            BeginInvoke(New MethodInvoker(AddressOf frmRegistration.Show))
         End If
 
         ' This single instance is shared by DoEdit and DoNewPrescription and disposed along with

@@ -47,6 +47,7 @@ Public Class StartTests
         Assert.True(isExpired)
 
         Dim form As frmDisplayXML = Program.Start(firstStart:=False)
+        Assert.False(form.Visible)
         Assert.True(form.frmRegistration.Visible)
         Assert.Equal("The trial has ended! To purchase, please visit", form.frmRegistration.Label5.Text)
     End Sub
