@@ -212,6 +212,7 @@ Module modDialog
         ElseIf nControlType = ED_SPECIAL Then
             bSpecialControl = True
         Else
+            nControlType = ED_NONE
             aDatePicker.Visible = False
             aDatePicker.Location = New Point(-100, -100)
             oldValue = labelControl.Text

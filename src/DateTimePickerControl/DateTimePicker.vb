@@ -20,9 +20,15 @@ Public Class DateTimePicker
         End Set
     End Property
 
-    ''' <summary>Opens the calendar, as the F4 key does.</summary>
+    ''' <summary>Opens the calendar, as a tap on the picker's arrow at its right edge does.</summary>
     Public Sub Drop()
-        OnKeyDown(New System.Windows.Forms.KeyEventArgs(System.Windows.Forms.Keys.F4))
+        OnMouseDown(New System.Windows.Forms.MouseEventArgs(System.Windows.Forms.MouseButtons.Left, 1, ClientSize.Width - 2 - System.Windows.Forms.SystemInformation.VerticalScrollBarWidth \ 2, ClientSize.Height \ 2, 0))
+    End Sub
+
+    ''' <summary>A hidden picker takes its open calendar with it, as a tap on the picker off its arrow does.</summary>
+    Protected Overrides Sub OnVisibleChanged(ByVal e As EventArgs)
+        MyBase.OnVisibleChanged(e)
+        If Not Visible Then OnMouseDown(New System.Windows.Forms.MouseEventArgs(System.Windows.Forms.MouseButtons.Left, 1, 0, 0, 0))
     End Sub
 End Class
 End Namespace

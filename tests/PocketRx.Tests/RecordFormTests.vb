@@ -146,6 +146,12 @@ Public Class RecordFormTests
         rx.oDatePicker3.Value = #1/2/2026#
         Click(rx.lblDateFilled)
         Assert.Equal(#1/2/2026#.ToShortDateString(), Record("Prescription", 0).GetAttribute("Origin_Date"))
+        Click(rx.lblRefillBy)
+        rx.oDatePicker3.Value = #1/9/2026#
+        rx.TabControl1.SelectedIndex = 0
+        rx.TabControl1.SelectedIndex = 2
+        Assert.Equal(#1/9/2026#.ToShortDateString(), Record("Prescription", 0).GetAttribute("Refill_By"))
+        Assert.Equal(#1/9/2026#.ToShortDateString(), rx.lblRefillBy.Text)
 
         rx.TabControl1.SelectedIndex = 1
         Click(rx.lblTakeUnit)
