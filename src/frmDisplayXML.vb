@@ -203,10 +203,11 @@ Public Class frmDisplayXML
         oNewXMLNode = oXMLNode.CloneNode(True)
         oXMLNode.ParentNode.AppendChild(oNewXMLNode)
 
-        ' Id and Name are overwritten on the clone. Without this the copy would carry the
+        ' Id, Name and the icon are overwritten on the clone. Without this the copy would carry the
         ' original's Id, and lookups by Id would hit either record.
         XMLSupport.SaveAttribute(oXML, oNewXMLNode, "Id", lIndex, fileName)
         XMLSupport.SaveAttribute(oXML, oNewXMLNode, "Name", tvText, fileName)
+        XMLSupport.SaveAttribute(oXML, oNewXMLNode, "Image", NodeIcon, fileName)
 
         ' A copied prescription gets an empty Oid_List. Otherwise the copy would list the
         ' original's calendar appointments, and deleting the copy in tvDeleteNode would remove the

@@ -85,6 +85,7 @@ Public Class MainWindowTests
         Dim form As frmDisplayXML = Program.Start()
         XMLSchemaSupport.addPrescription(gXML, "Amoxicillin", "", "", "", "Ann", Today, Today, "", "Active", "", "1", "tablet(s)", "", "", "", Today, "8:00 AM", "", "8:00 PM", "For", "", "", "", "TimesPer", "1", "1", "", gFileName, "9:00 AM", "1", "1", "week(s)")
         XMLSupport.SaveElement(gXML, gXML.GetElementsByTagName("Prescription")(0), "Oid_List", "7,8", gFileName)
+        XMLSupport.SaveAttribute(gXML, gXML.GetElementsByTagName("Prescription")(0), "Image", "10", gFileName)
         form.DisplayXML(gXML)
         form.TreeViewCtl1.SelectedNode = Category("Prescriptions").Nodes(0)
         form.mnuDuplicate.PerformClick()
@@ -94,6 +95,7 @@ Public Class MainWindowTests
         Assert.Equal("Ann", copy.GetAttribute("Patient"))
         Assert.Equal("", XMLSupport.GetElementText(copy, "Oid_List"))
         Assert.Equal("2", form.TreeViewCtl1.SelectedNode.Tag)
+        Assert.Equal(CStr(form.TreeViewCtl1.SelectedNode.ImageIndex), copy.GetAttribute("Image"))
     End Sub
 
     <Fact>
