@@ -119,11 +119,13 @@ Public Class ClipBoard
         bInternalChange = True
         If OpenClipboard(0) Then
             frombeginning = ctrl.SelectionStart
-            ' Preallocated buffer that wcsncpy writes into, taking at most MAXSIZE characters.
+            ' Preallocated buffer that wcsncpy writes into, taking at most MAXSIZE characters and
+            ' filling the rest with nulls, so the text ends at the first null.
             copystring = Space(MAXSIZE)
             pasteptr = GetClipboardData(CF_UNICODETEXT)
             If pasteptr Then
                 wcsncpy(copystring, pasteptr, MAXSIZE)
+                copystring = Split(copystring, vbNullChar)(0)
             Else
                 ' With no text on the clipboard the selection is still replaced, so pasting
                 ' deletes it.

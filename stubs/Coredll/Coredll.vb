@@ -140,7 +140,8 @@ Module Coredll
     End Function
 
     Public Function wcsncpy(ByRef lpString2 As String, ByVal p1 As Integer, ByVal length As Short) As Integer
-        lpString2 = Left(blocks(p1), length)
+        ' Like the C call, a shorter text is padded with nulls up to length.
+        lpString2 = Left(blocks(p1), length).PadRight(length, ChrW(0))
         Return p1
     End Function
 

@@ -17,6 +17,7 @@ Public Class ControlTests
         patient.Allergies.Select(0, 0)
         Raise(patient, "ToolBar1_ButtonClick", patient.ToolBar1, New ToolBarButtonClickEventArgs(patient.btnPaste))
         Assert.Equal("AspirinPenicillin, ", patient.Allergies.Text)
+        Assert.Equal(7, patient.Allergies.SelectionStart)
         Raise(patient, "ToolBar1_ButtonClick", patient.ToolBar1, New ToolBarButtonClickEventArgs(patient.btnUndo))
         Assert.Equal("Penicillin, ", patient.Allergies.Text)
         Assert.False(patient.btnUndo.Enabled)
