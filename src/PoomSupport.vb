@@ -401,8 +401,9 @@ Module PoomSupport
                 ForMod = ForMod - 1
             End If
 
-            'Add the appointment unless it was not added
-            oidList(TimesPerTmp) = AddAppointment(oPoom, Subject, Categories, StartDateList(TimesPerTmp), EndDateLocal, Notes, RecurrenceType, 1, "", ReminderSet, RecurrenceInterval, ForTmp, HasEndDate)
+            'Add the appointment unless it was not added. A series left with no doses, as the third
+            ' of 3 a day for 2 doses, is not added, so its entry stays 0.
+            If ForTmp > 0 Or ForAmountLoc = 0 Then oidList(TimesPerTmp) = AddAppointment(oPoom, Subject, Categories, StartDateList(TimesPerTmp), EndDateLocal, Notes, RecurrenceType, 1, "", ReminderSet, RecurrenceInterval, ForTmp, HasEndDate)
 
             ' On a failed add, appointments already created stay in the calendar with their oids
             ' in oidList. The failing entry is -1 and later ones are 0, and DeleteAppointments
@@ -523,9 +524,8 @@ SkipDates:
             StartDateList(0) = StartDate
         Else
             ' With several doses a day, the first slot sits at the window start on the start date,
-            ' not at the chosen start time. The string is read back into a Date by the current
-            ' culture, so this relies on month being read before day.
-            StartDateList(0) = CStr(DatePart("m", StartDate)) & "/" & CStr(DatePart("d", StartDate)) & "/" & CStr(DatePart("yyyy", StartDate)) & " " & CStr(DatePart("h", BetweenTimeStart)) & ":" & CStr(DatePart("n", BetweenTimeStart)) & ":00"
+            ' not at the chosen start time.
+            StartDateList(0) = New Date(DatePart("yyyy", StartDate), DatePart("m", StartDate), DatePart("d", StartDate), DatePart("h", BetweenTimeStart), DatePart("n", BetweenTimeStart), 0)
         End If
 
         For I = 1 To TimesPer - 1
@@ -555,7 +555,7 @@ SkipDates:
                 'yes: set the DateTime to be on Next Day
                 StartDateTmp = DateAdd("d", 1, StartDateTmp)
                 'set the time back to BetweenTimeStart
-                StartDateTmp = CStr(DatePart("m", StartDateTmp)) & "/" & CStr(DatePart("d", StartDateTmp)) & "/" & CStr(DatePart("yyyy", StartDateTmp)) & " " & CStr(DatePart("h", BetweenTimeStart)) & ":" & CStr(DatePart("n", BetweenTimeStart)) & ":00"
+                StartDateTmp = New Date(DatePart("yyyy", StartDateTmp), DatePart("m", StartDateTmp), DatePart("d", StartDateTmp), DatePart("h", BetweenTimeStart), DatePart("n", BetweenTimeStart), 0)
             End If
 
             ' A slot that overshoots the window end is moved to the next day at the window start
@@ -696,9 +696,11 @@ SkipDates:
 
         Dim I As Integer
 
+        ' True only when every listed appointment was deleted.
+        DeleteAppointments = True
         For I = 0 To UBound(oidList)
             If oidList(I) > 0 Then
-                DeleteAppointment(oPoom, oidList(I))
+                If Not DeleteAppointment(oPoom, oidList(I)) Then DeleteAppointments = False
                 ' Zeroing marks the entry as gone so later calls skip it, whatever
                 ' DeleteAppointment returned.
                 oidList(I) = 0

@@ -249,6 +249,7 @@ Module PoomTest
         oPattern.Occurrences = 1
         oPattern.NoEndDate = False
         oPattern.PatternEndDate = DateAdd(DateInterval.Day, 30, Today)
+        oAppt.Save()
     End Sub
 
     Public Sub TakeApptTest()

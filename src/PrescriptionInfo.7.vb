@@ -449,7 +449,7 @@ Partial Public Class PrescriptionInfo
                     Else
                         'Official end time will end up being between start and end time but later than the startdate (convenient)
                         betweenStart = startDateTime.ToShortTimeString
-                        betweenEnd = startDateTime.AddMinutes(remainingTime - DateDiff(DateInterval.Minute, startDateTime, endTime)).ToShortTimeString
+                        betweenEnd = startDateTime.AddMinutes(remainingTime - numMinApart).ToShortTimeString
                     End If
                 End If
             Else

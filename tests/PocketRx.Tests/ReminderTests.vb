@@ -60,6 +60,22 @@ Public Class ReminderTests
     End Sub
 
     <Fact>
+    Public Sub EveryHoursIsFittedToTheWakingHoursAroundTheTakeTime()
+        Dim form As frmDisplayXML = Program.Start()
+        form.mnuPrescription.PerformClick()
+        Dim rx As PrescriptionInfo = form.frmPrescriptionInfo
+        Raise(rx.obEvery, "OnClick", EventArgs.Empty)
+        rx.lblEvery.Text = "5"
+        rx.lblEveryUnit.Text = "hour(s)"
+        rx.ckScheduleAwake.Checked = True
+        rx.lblStartTime.Text = "7:00 PM"
+        Program.Answer(DialogResult.OK)
+        Press(rx, rx.btnCalendarAdd)
+        Assert.EndsWith("From:  " & #9:00:00 AM#.ToShortTimeString() & "-" & #7:00:00 PM#.ToShortTimeString(), Messages.Single())
+        Assert.Equal(#9:00:00 AM#.ToShortTimeString(), CType(Saved().GetElementsByTagName("Prescription")(0), XmlElement).GetAttribute("Between_Start_Time"))
+    End Sub
+
+    <Fact>
     Public Sub DeletingAPrescriptionRemovesItsReminders()
         Dim form As frmDisplayXML = Program.Start()
         form.mnuPrescription.PerformClick()
@@ -89,6 +105,14 @@ Public Class ReminderTests
 
         PoomSupport.BuildDailyStartDateList(3, #1/5/2026 11:30:00 AM#, #8:00:00 AM#, #8:00:00 PM#, exception, list, hasException)
         Assert.Equal({#1/5/2026 2:00:00 PM#, #1/5/2026 8:00:00 PM#, #1/6/2026 8:00:00 AM#}, list)
+        Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-GB")
+        Try
+            PoomSupport.BuildDailyStartDateList(3, #1/13/2026 11:30:00 AM#, #8:00:00 AM#, #8:00:00 PM#, exception, list, hasException)
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
+        Assert.Equal({#1/13/2026 2:00:00 PM#, #1/13/2026 8:00:00 PM#, #1/14/2026 8:00:00 AM#}, list)
 
         Assert.Equal(4, PoomSupport.ComputeTimesPerFromEvery(240, #8:00:00 AM#, #8:00:00 PM#))
         Assert.Equal(3, PoomSupport.ComputeTimesPerFromEvery(300, #8:00:00 AM#, #8:00:00 PM#))
@@ -110,6 +134,8 @@ Public Class ReminderTests
         Dim oids() As Long
         Assert.True(PoomSupport.AddTakeAppointments(appPO, "Rx", "1", "tablet(s)", "3", "day", "", "", "10", "dose(s)", #1/5/2026 8:00:00 AM#, Nothing, "For", "TimesPer", "PocketRx", "", True, #8:00:00 AM#, #8:00:00 PM#, "Ann", oids))
         Assert.Equal({4, 3, 3}, oids.Select(Function(o) Appointment(o).RecurrencePattern.Occurrences).ToArray())
+        Assert.True(PoomSupport.AddTakeAppointments(appPO, "Rx", "1", "tablet(s)", "3", "day", "", "", "2", "dose(s)", #1/5/2026 8:00:00 AM#, Nothing, "For", "TimesPer", "PocketRx", "", True, #8:00:00 AM#, #8:00:00 PM#, "Ann", oids))
+        Assert.Equal(0L, oids(2))
 
         Assert.True(PoomSupport.AddTakeAppointments(appPO, "Rx", "1", "tablet(s)", "", "day", "4", "hour(s)", "", "", #1/5/2026 8:00:00 AM#, #2/1/2026#, "Until", "Every", "PocketRx", "", True, #8:00:00 AM#, #8:00:00 PM#, "Ann", oids))
         Assert.Equal({8, 12, 16, 20}, oids.Select(Function(o) Appointment(o).Start.Hour).ToArray())
