@@ -8,7 +8,9 @@ Module XMLSupport
         oAttrib.Value = newValue
         ' A missing attribute leaves oAttrib as Nothing, so the assignment above raises an error
         ' that On Error Resume Next swallows; that error is the only route into addAttribute.
+        ' Errors in adding and saving reach the caller.
         If Err.Number <> 0 Then
+            On Error GoTo 0
             addAttribute(oXML, oElement.Attributes, attributeName, newValue)
         End If
         oXML.Save(fileName)

@@ -1,11 +1,11 @@
 Imports System.IO.Path
 Imports System.Reflection
 Imports OpenNETCF.Win32
-Public Structure HelpEventArgs
+Public Class HelpEventArgs
     Public helpInfo As HelpInfo
     Public retVal As Integer
     Public bHandled As Boolean
-End Structure
+End Class
 
 Public Delegate Sub HelpEventHandler(ByVal sender As Object, ByVal e As HelpEventArgs)
 
@@ -88,6 +88,12 @@ Public Class appAddDelList
             TreeNode = TreeViewCtl1.Nodes.Add(editBox.Text)
             If Not IsNothing(TreeNode) Then
                 XMLSupport.AddElement(iXML, iFile, iParent, iTag, iName, editBox.Text)
+                ' An entry that could not be written is taken off the list and stays in the box.
+                If Err.Number <> 0 Then
+                    TreeNode.Remove()
+                    MsgBox(Err.Description, MsgBoxStyle.OkOnly, "Error")
+                    Exit Sub
+                End If
                 editBox.Text = ""
                 ' Selecting the new node raises AfterSelect, which enables Delete and records it
                 ' as the selection.
@@ -100,6 +106,9 @@ Public Class appAddDelList
 
         If Not IsNothing(iXML) AndAlso Len(iSelectedText) > 1 Then
             XMLSupport.DeleteElement(iXML, iFile, iTag, iName, iSelectedText)
+            ' The deleted entry is no longer the selection; removing its node selects the next one,
+            ' if any is left.
+            iSelectedText = ""
             ' Index addresses the root Nodes collection; every entry sits at root level.
             TreeViewCtl1.Nodes(iSelectedIndex).Remove()
         End If

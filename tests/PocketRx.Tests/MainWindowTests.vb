@@ -138,5 +138,25 @@ Public Class MainWindowTests
         Click(policy.lblPolicyType)
         Assert.Equal({"Long-term Care", "Medical", "Prescription", "Vision"}, policy.oCmbInput1.Items.Cast(Of Object).Select(Function(i) CStr(i)).ToArray())
         policy.Close()
+
+        form.mnuPolicyTypes.PerformClick()
+        list = OpenForm(Of appAddDelList)()
+        For Each entry As TreeNode In list.TreeViewCtl1.Nodes.Cast(Of TreeNode).ToArray()
+            list.TreeViewCtl1.SelectedNode = entry
+            list.cmdDelete.PerformClick()
+        Next
+        list.cmdDelete.PerformClick()
+        Assert.Equal(0, Saved("settings.prx").GetElementsByTagName("Policy_Type").Count)
+        list.Close()
+
+        gAppSettingsFileName = IO.Path.Combine(Folder, "missing", "settings.prx")
+        form.mnuPolicyTypes.PerformClick()
+        list = OpenForm(Of appAddDelList)()
+        list.editBox.Text = "Dental"
+        Program.Answer(DialogResult.OK)
+        list.cmdAdd.PerformClick()
+        Assert.Equal(1, Messages.Count)
+        Assert.Equal(0, list.TreeViewCtl1.Nodes.Count)
+        Assert.Equal("Dental", list.editBox.Text)
     End Sub
 End Class
