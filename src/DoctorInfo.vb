@@ -372,6 +372,8 @@ Public Class DoctorInfo
         VScroll1.Maximum = Frame1.Size.Height - InputPanel1.Bounds.Height
         VScroll1.LargeChange = 48
         VScroll1.SmallChange = 24
+        ' ResizeFrames has put Frame1 back at the top, so the scroll bar goes back there too.
+        VScroll1.Value = 0
     End Sub
 
     ''' <summary>
@@ -399,7 +401,7 @@ Public Class DoctorInfo
                 If ctl.Top > Me.Height Then
                     newY = ctl.Top + Frame1.Top - Me.Height + ctl.Height + 20
                     Frame1.Top -= newY
-                    If -Frame1.Top < VScroll1.Value Then
+                    If -Frame1.Top < VScroll1.Maximum Then
                         VScroll1.Value = -Frame1.Top
                     Else
                         VScroll1.Value = VScroll1.Maximum

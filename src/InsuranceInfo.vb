@@ -632,7 +632,7 @@ Public Class InsuranceInfo
 
                     REM Don't allow scrollbar value to move scrollbar
                     REM off control as screen moves
-                    If -Frame1.Top < VScroll1.Value Then
+                    If -Frame1.Top < VScroll1.Maximum Then
                         VScroll1.Value = -Frame1.Top
                     Else
                         VScroll1.Value = VScroll1.Maximum

@@ -111,6 +111,7 @@ Public Class Line
                 End If
             End If
         End If
+        obPen.Dispose()
 
     End Sub
 

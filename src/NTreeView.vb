@@ -86,6 +86,7 @@ Friend Class NTreeView
                    TVGN_CARET, hitTestItem)
             End If
         End If
+        OpenNETCF.WinAPI.Core.LocalFree(hwndTest)
     End Sub
 
 End Class

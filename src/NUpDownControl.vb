@@ -123,6 +123,7 @@ Public Class NUpDownControl
         'Create Graphics Area in Memory
         If m_Bmp Is Nothing OrElse m_Bmp.Width <> Width OrElse _
         m_Bmp.Height <> Height Then
+            If m_Bmp IsNot Nothing Then m_Graphics.Dispose() : m_Bmp.Dispose()
             m_Bmp = New Bitmap(Width, Height)
             m_Graphics = Graphics.FromImage(m_Bmp)
             'Define Coordonate for Arrow Up
@@ -145,6 +146,7 @@ Public Class NUpDownControl
         End If
         'CreatePenFrame and re-Create Brush if control forecolor change
         If m_BrushFore Is Nothing OrElse Not m_BrushFore.Color.Equals(ForeColor) Then
+            If m_BrushFore IsNot Nothing Then m_BrushFore.Dispose()
             m_BrushFore = New SolidBrush(ForeColor)
         End If
         'Create Brush when Control disabled

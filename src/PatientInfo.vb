@@ -436,7 +436,7 @@ Public Class PatientInfo
                     ' control Height 20 give adj = 92.
                     adj = aCtl.Top + Frame1.Top - (Me.Height) + aCtl.Height + 20
                     Frame1.Top = Frame1.Top - adj
-                    If -Frame1.Top < VScroll1.Value Then
+                    If -Frame1.Top < VScroll1.Maximum Then
                         VScroll1.Value = -Frame1.Top
                     Else
                         VScroll1.Value = VScroll1.Maximum
@@ -503,9 +503,11 @@ Public Class PatientInfo
         If oNode Is Nothing Then
             MsgBox("Item not found.", MsgBoxStyle.OkOnly, "Error")
         Else
-            ' Notes is emptied before loading so that a record without a Notes text node does not
-            ' show the previous patient's notes.
+            ' The text boxes are emptied before loading so that a record without their text nodes
+            ' does not show the previous patient's notes, allergies or conditions.
             Me.Notes.Text = ""
+            Me.Allergies.Text = ""
+            Me.MedCond.Text = ""
             ProcessPatientXMLNode(oNode)
             SetupStatusBar()
             ShowFrame(Me.Frame1, 0, FrameTop)

@@ -340,7 +340,7 @@ Public Class PharmacyInfo
                     If .Top > Me.Height Then
                         intScroll = .Top + Me.Frame1.Top - Me.Height + .Height + 20
                         Me.Frame1.Top = Me.Frame1.Top - intScroll
-                        If -Me.Frame1.Top < Me.VScroll1.Value Then
+                        If -Me.Frame1.Top < Me.VScroll1.Maximum Then
                             Me.VScroll1.Value = -Me.Frame1.Top
                         Else
                             Me.VScroll1.Value = Me.VScroll1.Maximum

@@ -118,10 +118,11 @@ Partial Public Class PrescriptionInfo
             Exit Sub
         End If
 
-        ' If the pending edit cannot be committed, the selection is forced back to tab 1.
+        ' If the pending edit cannot be committed, the selection is forced back to the tab whose
+        ' frame holds the edit box.
         If HideControl(editBox, multiLineEditBox, oCmbInput, oDatePicker, oldValue) = False Then
             bDoNotChange = True
-            TabControl1.SelectedIndex = 1
+            TabControl1.SelectedTab = editBox.Parent.Parent
             Exit Sub
         End If
         editBox = editBox1
@@ -480,7 +481,7 @@ Partial Public Class PrescriptionInfo
                 If tmpControl.Top > Me.Height Then
                     dif = tmpControl.Top + Frame1.Top - Me.Height + tmpControl.Height + 20
                     Frame1.Top = Frame1.Top - dif
-                    If -Frame1.Top < VScroll1.Value Then
+                    If -Frame1.Top < VScroll1.Maximum Then
                         VScroll1.Value = -Frame1.Top
                     Else
                         VScroll1.Value = VScroll1.Maximum

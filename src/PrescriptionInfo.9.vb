@@ -284,8 +284,8 @@ Partial Public Class PrescriptionInfo
 
         ' Choosing the "..." entry swaps the combo for a free-text box over the same spot, for a
         ' value not in the list.
-        If (oCmbInput.Text = OTHER_STRING) Then
-            PositionEditControl(editBox, oCmbInput, "")
+        If (oCmbInput2.Text = OTHER_STRING) Then
+            PositionEditControl(editBox, oCmbInput2, "")
         End If
 
     End Sub

@@ -23,6 +23,11 @@ Namespace OpenNETCF.WinAPI
             Marshal.Copy(New Byte(CInt(uBytes) - 1) {}, 0, block, CInt(uBytes))
             Return block
         End Function
+
+        Public Shared Function LocalFree(ByVal hMem As IntPtr) As IntPtr
+            Marshal.FreeHGlobal(hMem)
+            Return IntPtr.Zero
+        End Function
     End Class
 
     Public Class Win32Window

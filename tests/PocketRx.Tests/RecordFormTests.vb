@@ -52,6 +52,15 @@ Public Class RecordFormTests
         Assert.Equal("", XMLSupport.GetElementText(Record("Patient", 0), "Notes"))
         WaitForPause(patient.m_Tmr)
         Assert.Equal("Sees Dr. Who yearly", XMLSupport.GetElementText(Record("Patient", 0), "Notes"))
+        patient.Allergies.Text = "Penicillin"
+        patient.MedCond.Text = "Asthma"
+        WaitForPause(patient.m_Tmr)
+        Dim other As XmlElement = gXML.CreateElement("Patient")
+        other.SetAttribute("Id", "99")
+        gXML.GetElementsByTagName("Patients")(0).AppendChild(other)
+        patient.Display(gXML, "99")
+        Assert.Equal("", patient.Allergies.Text)
+        Assert.Equal("", patient.MedCond.Text)
         patient.Close()
     End Sub
 
@@ -99,6 +108,9 @@ Public Class RecordFormTests
         doctor.editBox.Text = "Dr. Jones"
         Click(doctor.lblOfficePhone)
         doctor.editBox.Text = "555-0100"
+        doctor.VScroll1.Value = 24
+        Raise(doctor, "OnResize", EventArgs.Empty)
+        Assert.Equal(doctor.VScroll1.Top - doctor.VScroll1.Value, doctor.Frame1.Top)
         doctor.Close()
         Assert.Equal("Dr. Jones", Record("Doctor", 0).GetAttribute("Name"))
         Assert.Equal("555-0100", Record("Doctor", 0).GetAttribute("Office_Phone"))
