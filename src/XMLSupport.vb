@@ -13,6 +13,7 @@ Module XMLSupport
             On Error GoTo 0
             addAttribute(oXML, oElement.Attributes, attributeName, newValue)
         End If
+        On Error GoTo 0
         oXML.Save(fileName)
     End Sub
     Public Sub SaveElement(ByRef oXML As XmlDocument, ByRef oElement As XmlElement, ByVal elementName As String, ByVal newValue As String, ByVal fileName As String)

@@ -34,7 +34,7 @@ Public Class DataTests
         XMLSupport.DeleteElement(gXML, gFileName, "Patient", "Id", "9")
         Assert.Equal({"2", "3"}, Saved().GetElementsByTagName("Patient").Cast(Of XmlElement).Select(Function(p) p.GetAttribute("Id")).ToArray())
         Assert.Equal("Cyrus", CType(Saved().GetElementsByTagName("Patient").Item(1), XmlElement).GetAttribute("Name"))
-        Assert.ThrowsAny(Of IO.IOException)(Sub() XMLSupport.SaveAttribute(gXML, gXML.GetElementsByTagName("Patient")(0), "Name", "Al", IO.Path.Combine(Folder, "missing", "data.prx")))
+        Assert.ThrowsAny(Of IO.IOException)(Sub() XMLSupport.SaveAttribute(gXML, gXML.GetElementsByTagName("Patient")(0), "Image", "1", IO.Path.Combine(Folder, "missing", "data.prx")))
     End Sub
 
     <Fact>
