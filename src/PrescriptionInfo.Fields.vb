@@ -497,7 +497,7 @@ Partial Public Class PrescriptionInfo
         PositionCboControl(oCmbInput, lblBetweenStartTime, lnBetweenStartTime)
     End Sub
 
-    Private Sub lblBetweenEndtime_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles lblBetweenEndTime.TextChanged
+    Private Sub lblBetweenEndTime_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles lblBetweenEndTime.TextChanged
         If Not populatingForm Then
             Dim bOK As Boolean = True
             ' Same rule as the start time: the end time triggers a rebuild only when the
@@ -517,7 +517,7 @@ Partial Public Class PrescriptionInfo
             End If
         End If
     End Sub
-    Private Sub lblBetweenEndtime_GotFocus(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles lblBetweenEndTime.GotFocus
+    Private Sub lblBetweenEndTime_GotFocus(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles lblBetweenEndTime.GotFocus
 
         PopulateCboWithTimes(oCmbInput, False)
 
@@ -559,7 +559,7 @@ Partial Public Class PrescriptionInfo
     ''' This runs on Click despite its name. Clicking the already selected option does nothing, so
     ''' the reminder isn't rebuilt for no change.
     ''' </summary>
-    Private Sub obFor_GotFocus(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles obFor.Click
+    Private Sub obFor_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles obFor.Click
         If Not populatingForm Then
             If OptionButtonSelected(obFor) Then
                 'Do nothing

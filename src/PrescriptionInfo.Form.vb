@@ -10,7 +10,7 @@ Partial Public Class PrescriptionInfo
     ''' The shared gClipBoard undo object and the frame 1 controls are the defaults; tab changes
     ''' retarget the edit references.
     ''' </summary>
-    Private Sub InsuranceInfo_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub PrescriptionInfo_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         oUndo = gClipBoard
         oDatePicker = oDatePicker1
@@ -38,7 +38,7 @@ Partial Public Class PrescriptionInfo
         End Try
 
     End Sub
-    Private Sub InsuranceInfo_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
+    Private Sub PrescriptionInfo_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
 
         ' If the pending inline edit cannot be committed, the close is cancelled and the edit
         ' stays open.
@@ -73,10 +73,10 @@ Partial Public Class PrescriptionInfo
 
     End Sub
 
-    Private Sub InsuranceInfo_Closed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Closed
+    Private Sub PrescriptionInfo_Closed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Closed
     End Sub
 
-    Private Sub InsuranceInfo_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
+    Private Sub PrescriptionInfo_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
         'If form is not initialized Or we should really close Then do nothing
 
         If Me.bInitialized = False Then

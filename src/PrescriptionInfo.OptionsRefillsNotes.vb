@@ -5,7 +5,7 @@ Partial Public Class PrescriptionInfo
 
 
     'UPGRADE_INFO (#0101): An event obAlways.GotFocus was added. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="A9CE310F-819D-42C1-AF49-ED781FA180F4"'
-    Private Sub obAlways_GotFocus(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles obAlways.Click
+    Private Sub obAlways_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles obAlways.Click
 
         Dim oldForFlag As Boolean
         Dim oldAlwaysFlag As Boolean
@@ -50,7 +50,7 @@ Partial Public Class PrescriptionInfo
     End Sub
 
     'UPGRADE_INFO (#0101): An event obUntil.GotFocus was added. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="A9CE310F-819D-42C1-AF49-ED781FA180F4"'
-    Private Sub obUntil_GotFocus(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles obUntil.Click
+    Private Sub obUntil_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles obUntil.Click
 
         Dim oldForFlag As Boolean
         Dim oldAlwaysFlag As Boolean
@@ -86,7 +86,7 @@ Partial Public Class PrescriptionInfo
     End Sub
 
     'UPGRADE_INFO (#0101): An event obTimesPer.GotFocus was added. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="A9CE310F-819D-42C1-AF49-ED781FA180F4"'
-    Private Sub obTimesPer_GotFocus(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles obTimesPer.Click
+    Private Sub obTimesPer_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles obTimesPer.Click
 
         Dim oldTimesPerFlag As Boolean
         Dim oldEveryFlag As Boolean
@@ -120,7 +120,7 @@ Partial Public Class PrescriptionInfo
     End Sub
 
     'UPGRADE_INFO (#0101): An event obEvery.GotFocus was added. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="A9CE310F-819D-42C1-AF49-ED781FA180F4"'
-    Private Sub obEvery_GotFocus(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles obEvery.Click
+    Private Sub obEvery_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles obEvery.Click
 
         Dim oldTimesPerFlag As Boolean
         Dim oldEveryFlag As Boolean
@@ -280,7 +280,7 @@ Partial Public Class PrescriptionInfo
     End Sub
 
     'UPGRADE_INFO (#0101): An event oCmbInput2.TextChanged was added. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="A9CE310F-819D-42C1-AF49-ED781FA180F4"'
-    Private Sub lbloCmbInput2_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles oCmbInput2.SelectedIndexChanged
+    Private Sub oCmbInput2_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles oCmbInput2.SelectedIndexChanged
 
         ' Choosing the "..." entry swaps the combo for a free-text box over the same spot, for a
         ' value not in the list.

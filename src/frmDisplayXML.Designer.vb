@@ -28,15 +28,15 @@ Partial Class frmDisplayXML
     Friend WithEvents mnuOptions As System.Windows.Forms.MenuItem
     Friend WithEvents mnuPolicyTypes As System.Windows.Forms.MenuItem
     Friend WithEvents mnuUnitNames As System.Windows.Forms.MenuItem
-    Friend WithEvents MenuItem2 As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuRegistration As System.Windows.Forms.MenuItem
     Public WithEvents iconList As System.Windows.Forms.ImageList
     Public WithEvents commandButtonList As System.Windows.Forms.ImageList
     Friend WithEvents TreeViewCtl1 As PocketRx.NTreeView
     Friend WithEvents ContextMenu1 As System.Windows.Forms.ContextMenu
-    Friend WithEvents MenuItem3 As System.Windows.Forms.MenuItem
-    Friend WithEvents MenuItem5 As System.Windows.Forms.MenuItem
-    Friend WithEvents MenuItem6 As System.Windows.Forms.MenuItem
-    Friend WithEvents MenuItem4 As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuContextEdit As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuContextDelete As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuContextDuplicate As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuContextNew As System.Windows.Forms.MenuItem
     Friend WithEvents lblTrialInfo As System.Windows.Forms.Label
     Friend WithEvents ImageCtl1 As System.Windows.Forms.PictureBox
 
@@ -57,15 +57,15 @@ Partial Class frmDisplayXML
         Me.mnuOptions = New System.Windows.Forms.MenuItem
         Me.mnuPolicyTypes = New System.Windows.Forms.MenuItem
         Me.mnuUnitNames = New System.Windows.Forms.MenuItem
-        Me.MenuItem2 = New System.Windows.Forms.MenuItem
+        Me.mnuRegistration = New System.Windows.Forms.MenuItem
         Me.iconList = New System.Windows.Forms.ImageList
         Me.commandButtonList = New System.Windows.Forms.ImageList
         Me.TreeViewCtl1 = New PocketRx.NTreeView
         Me.ContextMenu1 = New System.Windows.Forms.ContextMenu
-        Me.MenuItem3 = New System.Windows.Forms.MenuItem
-        Me.MenuItem5 = New System.Windows.Forms.MenuItem
-        Me.MenuItem6 = New System.Windows.Forms.MenuItem
-        Me.MenuItem4 = New System.Windows.Forms.MenuItem
+        Me.mnuContextEdit = New System.Windows.Forms.MenuItem
+        Me.mnuContextDelete = New System.Windows.Forms.MenuItem
+        Me.mnuContextDuplicate = New System.Windows.Forms.MenuItem
+        Me.mnuContextNew = New System.Windows.Forms.MenuItem
         Me.lblTrialInfo = New System.Windows.Forms.Label
         Me.ImageCtl1 = New System.Windows.Forms.PictureBox
         Me.MainMenu1.MenuItems.Add(Me.mnuNewDrop)
@@ -92,12 +92,12 @@ Partial Class frmDisplayXML
         Me.mnuToolsDrop.MenuItems.Add(Me.mnuOptions)
         Me.mnuToolsDrop.MenuItems.Add(Me.mnuPolicyTypes)
         Me.mnuToolsDrop.MenuItems.Add(Me.mnuUnitNames)
-        Me.mnuToolsDrop.MenuItems.Add(Me.MenuItem2)
+        Me.mnuToolsDrop.MenuItems.Add(Me.mnuRegistration)
         Me.mnuToolsDrop.Text = "Tools"
         Me.mnuOptions.Text = "Options..."
         Me.mnuPolicyTypes.Text = "Policy Types..."
         Me.mnuUnitNames.Text = "Unit Names..."
-        Me.MenuItem2.Text = "Registration..."
+        Me.mnuRegistration.Text = "Registration..."
         Me.iconList.Images.Add(CType(resources.GetObject("resource"), System.Drawing.Image))
         Me.iconList.Images.Add(CType(resources.GetObject("resource1"), System.Drawing.Image))
         Me.iconList.Images.Add(CType(resources.GetObject("resource2"), System.Drawing.Image))
@@ -149,14 +149,14 @@ Partial Class frmDisplayXML
         Me.TreeViewCtl1.ImageList = Me.iconList
         Me.TreeViewCtl1.Location = New System.Drawing.Point(8, 8)
         Me.TreeViewCtl1.Size = New System.Drawing.Size(208, 144)
-        Me.ContextMenu1.MenuItems.Add(Me.MenuItem3)
-        Me.ContextMenu1.MenuItems.Add(Me.MenuItem5)
-        Me.ContextMenu1.MenuItems.Add(Me.MenuItem6)
-        Me.ContextMenu1.MenuItems.Add(Me.MenuItem4)
-        Me.MenuItem3.Text = "Edit"
-        Me.MenuItem5.Text = "Delete"
-        Me.MenuItem6.Text = "Duplicate"
-        Me.MenuItem4.Text = "New"
+        Me.ContextMenu1.MenuItems.Add(Me.mnuContextEdit)
+        Me.ContextMenu1.MenuItems.Add(Me.mnuContextDelete)
+        Me.ContextMenu1.MenuItems.Add(Me.mnuContextDuplicate)
+        Me.ContextMenu1.MenuItems.Add(Me.mnuContextNew)
+        Me.mnuContextEdit.Text = "Edit"
+        Me.mnuContextDelete.Text = "Delete"
+        Me.mnuContextDuplicate.Text = "Duplicate"
+        Me.mnuContextNew.Text = "New"
         Me.lblTrialInfo.Location = New System.Drawing.Point(8, 229)
         Me.lblTrialInfo.Size = New System.Drawing.Size(208, 16)
         Me.lblTrialInfo.Text = "Trial Version: 12 days remaining!"

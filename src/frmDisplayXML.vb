@@ -46,7 +46,7 @@ Public Class frmDisplayXML
         lnBtm.Parent = Me
     End Sub
 
-    Private Sub Form1_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmDisplayXML_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         ' This runs before the two Load calls, which read the global file names.
         Globals.InitializeGlobals()
@@ -460,7 +460,7 @@ Public Class frmDisplayXML
 
     End Sub
 
-    Private Sub mnuEditDrop_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuEditDrop.Popup
+    Private Sub mnuEditDrop_Popup(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuEditDrop.Popup
 
         Dim bHasTag As Boolean
         If Not TreeViewCtl1.SelectedNode Is Nothing Then
@@ -529,24 +529,20 @@ Public Class frmDisplayXML
         DoNewPharmacy()
     End Sub
 
-    Private Sub MenuItem1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
-
-    End Sub
-
-    Private Sub MenuItem2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem2.Click
+    Private Sub mnuRegistration_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuRegistration.Click
         frmRegistration.Show()
         Me.Hide()
     End Sub
 
-    Private Sub MenuItem3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem3.Click
+    Private Sub mnuContextEdit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuContextEdit.Click
         DoEdit()
     End Sub
 
-    Private Sub MenuItem5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem5.Click
+    Private Sub mnuContextDelete_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuContextDelete.Click
         DoDelete()
     End Sub
 
-    Private Sub MenuItem6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem6.Click
+    Private Sub mnuContextDuplicate_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuContextDuplicate.Click
         DoDuplicate()
     End Sub
 
@@ -554,7 +550,7 @@ Public Class frmDisplayXML
     ''' On a record node the new item goes to the record's category, taken from the parent's Tag. On
     ''' a category node it goes to that category. Anything else matches no case and does nothing.
     ''' </summary>
-    Private Sub MenuItem4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem4.Click
+    Private Sub mnuContextNew_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuContextNew.Click
         'New Item
         Dim newNodeParent As String = ""
         If Not TreeViewCtl1.SelectedNode Is Nothing Then
@@ -758,7 +754,7 @@ Public Class frmDisplayXML
                             oPolicy.Show()
                             Me.Hide()
                         Case "Prescriptions"
-                            ' The prescription form is the single instance created in Form1_Load
+                            ' The prescription form is the single instance created in frmDisplayXML_Load
                             ' and reused. The other record types get a new form each time.
                             Me.frmPrescriptionInfo.Display(gXML, TreeViewCtl1.SelectedNode.Tag)
                             Me.frmPrescriptionInfo.Show()

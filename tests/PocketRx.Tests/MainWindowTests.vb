@@ -29,7 +29,7 @@ Public Class MainWindowTests
     Public Sub ContextMenuNewAddsToTheSelectedCategory()
         Dim form As frmDisplayXML = Program.Start()
         form.TreeViewCtl1.SelectedNode = Category("Pharmacies")
-        form.MenuItem4.PerformClick()
+        form.mnuContextNew.PerformClick()
         Application.DoEvents()
         Assert.Same(Category("Pharmacies"), form.TreeViewCtl1.SelectedNode.Parent)
         Assert.Equal(1, Saved().GetElementsByTagName("Pharmacy").Count)
@@ -75,7 +75,7 @@ Public Class MainWindowTests
 
         AppSupport.SavePromptWarnSetting("Delete_Item", 0)
         form.TreeViewCtl1.SelectedNode = Category("Patients").Nodes(0)
-        form.MenuItem5.PerformClick()
+        form.mnuContextDelete.PerformClick()
         Assert.Equal(0, Saved().GetElementsByTagName("Patient").Count)
         Assert.Equal(2, Messages.Count)
     End Sub

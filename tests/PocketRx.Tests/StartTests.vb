@@ -55,7 +55,7 @@ Public Class StartTests
     <Fact>
     Public Sub RegistrationRefusesABadEmailOrKey()
         Dim form As frmDisplayXML = Program.Start()
-        form.MenuItem2.PerformClick()
+        form.mnuRegistration.PerformClick()
         Dim registration As Registration = form.frmRegistration
         Assert.True(registration.pnlPleaseRegister.Visible)
         Dim tries(,) As String = {{"bob", "1A2B"}, {"bob@example.com", "ZZZZ"}, {"bob@example.com", "1A2B"}, {"bob@example.com", "1A2"}}
