@@ -73,18 +73,10 @@ Public Class DoctorInfo
     End Sub
 
     Private Sub DoctorInfo_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Dim bDone As Boolean = False
         oUndo = gClipBoard
         PositionFrame1Fields()
         ResizeFrames()
         SetupToolbar()
-        Try
-            bDone = True
-        Catch ex As System.Exception
-            bDone = True
-        End Try
-        If bDone Then
-        End If
     End Sub
 
     Private Sub DoctorInfo_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing

@@ -204,19 +204,6 @@ Public Class InsuranceInfo
         REM Update the form caption
         Me.Text = "PocketRx"
 
-        REM Prevents exceptions in horizontal desktop
-        REM while the status bar calculates its height
-        REM May result from setting of large fonts in desktop settings
-        Dim bUseOnResizeSub As Boolean = False
-        Try
-            bUseOnResizeSub = True
-        Catch exIgnore As Exception
-            bUseOnResizeSub = True
-        End Try
-        If bUseOnResizeSub Then
-
-        End If
-
     End Sub
 
     Private Sub InsuranceInfo_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing

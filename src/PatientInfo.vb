@@ -99,11 +99,6 @@ Public Class PatientInfo
         TabControl1.SelectedIndex = 0
         Me.Text = "PocketRx"
 
-        Try
-            Exit Sub
-        Catch
-        End Try
-
     End Sub
 
     Private Sub PatientInfo_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing

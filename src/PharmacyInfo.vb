@@ -69,15 +69,6 @@ Public Class PharmacyInfo
         TabControl1.SelectedIndex = 0
         Me.Text = "PocketRx"
 
-        Dim bOK As Boolean = False
-        Try
-            bOK = True
-        Catch ex As Exception
-            bOK = True
-        End Try
-        If bOK Then
-        End If
-
     End Sub
 
     ''' <summary>

@@ -30,13 +30,6 @@ Partial Public Class PrescriptionInfo
         'Initialize the inputpanel enabled to true
         InputPanel1.Enabled = True
 
-        Dim sTest As Boolean = False
-        Try
-            sTest = True
-        Catch ex As Exception
-            sTest = True
-        End Try
-
     End Sub
     Private Sub PrescriptionInfo_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
 

@@ -27,23 +27,9 @@ Public Class appAddDelList
     End Sub
 
     Private Sub appAddDelList_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Dim bFound As Boolean = False
-
         ' Set the Form Caption
         Me.Text = "PocketRx"
         InputPanel1.Enabled = True
-
-        Try
-
-            bFound = True
-        Catch ex As Exception
-            bFound = True
-
-        End Try
-
-        If bFound = True Then
-        End If
-
 
     End Sub
 

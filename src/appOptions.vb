@@ -8,30 +8,12 @@ Public Class appOptions
 
     Private Sub appOptions_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
-        Dim WindowsCEFlag As Boolean
-
-        WindowsCEFlag = False
-
         Me.Text = "PocketRx"
 
         PositionFrame1Fields()
 
         ' Turn on inputpanel control support
         InputPanel1.Enabled = True
-
-        Try
-
-            WindowsCEFlag = True
-        Catch excp As Exception
-
-            WindowsCEFlag = True
-
-        End Try
-
-        If WindowsCEFlag Then
-
-        End If
-
 
     End Sub
 

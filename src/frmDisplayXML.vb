@@ -103,20 +103,10 @@ Public Class frmDisplayXML
         ' this form.
         frmPrescriptionInfo = New PrescriptionInfo
 
-        Dim bFields As Boolean = False
-        Try
-            bFields = True
-
-        Catch exx As Exception
-            bFields = True
-        End Try
-
-        If bFields Then
-            ' The Help item is added at run time, after the designer's Tools items, so it is
-            ' always the last entry in that menu.
-            mnuToolsDrop.MenuItems.Add(mnuHelp)
-            AddHandler mnuHelp.Click, AddressOf Me.HelpHandlerOpt
-        End If
+        ' The Help item is added at run time, after the designer's Tools items, so it is
+        ' always the last entry in that menu.
+        mnuToolsDrop.MenuItems.Add(mnuHelp)
+        AddHandler mnuHelp.Click, AddressOf Me.HelpHandlerOpt
 
     End Sub
 
