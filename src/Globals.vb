@@ -100,15 +100,15 @@ Module Globals
     ''' until this sets them.
     ''' </summary>
     Public Sub InitializeGlobals()
-        Dim sApplicationPataghName As String
+        Dim sApplicationPathName As String
         ' The data and settings files are kept in the same folder as the running executable, not
         ' in a fixed folder.
-        sApplicationPataghName = Path.GetDirectoryName(New Uri(System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase).LocalPath)
+        sApplicationPathName = Path.GetDirectoryName(New Uri(System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase).LocalPath)
         ' Example: with the executable in \Program Files\PocketRx, the data file is \Program
         ' Files\PocketRx\data.prx.
-        gFileName = sApplicationPataghName + "\data.prx"
+        gFileName = sApplicationPathName + "\data.prx"
         ' The settings use the same .prx extension as the data file, so only the name tells the
         ' two files apart.
-        gAppSettingsFileName = sApplicationPataghName + "\settings.prx"
+        gAppSettingsFileName = sApplicationPathName + "\settings.prx"
     End Sub
 End Module

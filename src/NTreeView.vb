@@ -34,10 +34,8 @@ Friend Class NTreeView
         Dim pointCount As Short
         Dim hitInfo As New HitTestInfo
         Dim pt As New Point
-        pt = Nothing
         Dim hitTestItem As IntPtr
         Dim hdc As IntPtr
-        hdc = Nothing
         ' The raw stylus point is rescaled below before ScreenToClient treats it as screen pixels.
         GetMouseMovePoints(pt, 1, pointCount)
         Dim wasCaptured As Boolean = Me.Capture
@@ -62,8 +60,6 @@ Friend Class NTreeView
              vertPixels / (vertMillimeters * 2125 / 100)
         ' Release the screen DC as soon as the metrics are read.
         ReleaseDC(0, hdc)
-        Dim locFlags As UInt32 = Convert.ToUInt32(TVM_HITTEST)
-        Dim message As UInt32 = Convert.ToUInt32(TVM_SELECTITEM)
         pt.x = CInt(pt.x * horzScale)
         pt.y = CInt(pt.y * vertScale)
         ScreenToClient(hwnd, pt)
@@ -72,21 +68,21 @@ Friend Class NTreeView
         hitInfo.flags = 0
         ' Zero-filled block sized to the marshaled HitTestInfo; the tree view writes the hit flags
         ' back into it.
-        Dim hwndTest As IntPtr = OpenNETCF.WinAPI.Core.LocalAlloc(Convert.ToUInt32(&H40), Convert.ToUInt32(Marshal.SizeOf(GetType(HitTestInfo))))
-        Marshal.StructureToPtr(hitInfo, hwndTest, False)
-        hitTestItem = OpenNETCF.WinAPI.Win32Window.SendMessage(hwnd, locFlags, 0, _
-             hwndTest)
-        If hwndTest.ToInt32 <> 0 Then
+        Dim hitInfoPtr As IntPtr = OpenNETCF.WinAPI.Core.LocalAlloc(Convert.ToUInt32(&H40), Convert.ToUInt32(Marshal.SizeOf(GetType(HitTestInfo))))
+        Marshal.StructureToPtr(hitInfo, hitInfoPtr, False)
+        hitTestItem = OpenNETCF.WinAPI.Win32Window.SendMessage(hwnd, TVM_HITTEST, 0, _
+             hitInfoPtr)
+        If hitInfoPtr.ToInt32 <> 0 Then
             Dim outStruct As New HitTestInfo
-            Marshal.PtrToStructure(hwndTest, outStruct)
+            Marshal.PtrToStructure(hitInfoPtr, outStruct)
             ' Selects only when the tap is on an item's icon, label or state image; other hits
             ' leave the selection unchanged.
             If (outStruct.flags And TVHT_ONITEM) > 0 Then
-                OpenNETCF.WinAPI.Win32Window.SendMessage(hwnd, message, _
+                OpenNETCF.WinAPI.Win32Window.SendMessage(hwnd, TVM_SELECTITEM, _
                    TVGN_CARET, hitTestItem)
             End If
         End If
-        OpenNETCF.WinAPI.Core.LocalFree(hwndTest)
+        OpenNETCF.WinAPI.Core.LocalFree(hitInfoPtr)
     End Sub
 
 End Class

@@ -12,7 +12,7 @@ Public Class NUpDownControl
     Private m_Graphics As Graphics
     Private m_BrushFrame As SolidBrush, m_PenFrame As Pen, m_BrushFore As SolidBrush
     Private m_BrushDisabled As SolidBrush
-    Private ArrPtsLeft(2), ArrPtsRight(2) As Point
+    Private ArrPtsUp(2), ArrPtsDown(2) As Point
     Private m_Value As Integer = 0, m_Minimum As Integer = 0, m_Maximum As Integer = 100
 
 #End Region
@@ -98,9 +98,9 @@ Public Class NUpDownControl
         'Draw Rectangle Button Border down
         m_Graphics.DrawRectangle(m_PenFrame, Width - 13, Height \ 2, 12, Height \ 2)
         'fill Arrow Up
-        m_Graphics.FillPolygon(m_BrushFrame, ArrPtsLeft)
+        m_Graphics.FillPolygon(m_BrushFrame, ArrPtsUp)
         'FillArrow Down
-        m_Graphics.FillPolygon(m_BrushFrame, ArrPtsRight)
+        m_Graphics.FillPolygon(m_BrushFrame, ArrPtsDown)
         'Draw Rectangle Control Border
         m_Graphics.DrawRectangle(m_PenFrame, 0, 0, Width - 1, Height - 1)
 
@@ -127,11 +127,11 @@ Public Class NUpDownControl
             m_Bmp = New Bitmap(Width, Height)
             m_Graphics = Graphics.FromImage(m_Bmp)
             'Define Coordonate for Arrow Up
-            ArrPtsLeft(0).X = Width - 3 : ArrPtsLeft(1).X = Width - 7 : ArrPtsLeft(2).X = Width - 11
-            ArrPtsLeft(0).Y = CInt(Height / 4) + 2 : ArrPtsLeft(1).Y = ArrPtsLeft(0).Y - 5 : ArrPtsLeft(2).Y = ArrPtsLeft(0).Y
+            ArrPtsUp(0).X = Width - 3 : ArrPtsUp(1).X = Width - 7 : ArrPtsUp(2).X = Width - 11
+            ArrPtsUp(0).Y = CInt(Height / 4) + 2 : ArrPtsUp(1).Y = ArrPtsUp(0).Y - 5 : ArrPtsUp(2).Y = ArrPtsUp(0).Y
             'Define Coordonate for Arrow Down
-            ArrPtsRight(0).X = Width - 3 : ArrPtsRight(1).X = Width - 10 : ArrPtsRight(2).X = Width - 7
-            ArrPtsRight(0).Y = CInt(Height / 4) * 3 - 2 : ArrPtsRight(1).Y = ArrPtsRight(0).Y : ArrPtsRight(2).Y = ArrPtsRight(0).Y + 4
+            ArrPtsDown(0).X = Width - 3 : ArrPtsDown(1).X = Width - 10 : ArrPtsDown(2).X = Width - 7
+            ArrPtsDown(0).Y = CInt(Height / 4) * 3 - 2 : ArrPtsDown(1).Y = ArrPtsDown(0).Y : ArrPtsDown(2).Y = ArrPtsDown(0).Y + 4
         End If
     End Sub
 

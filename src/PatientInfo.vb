@@ -673,7 +673,7 @@ Public Class PatientInfo
         modDialog.PositionEditControl(Me.editBox, Me.lblEmgPhone, lnEmgPhone)
     End Sub
 
-    Dim n As Integer
+    Dim previousAllergiesLength As Integer
     ''' <summary>
     ''' Each keystroke restarts the one-second timer by disabling and re-enabling it, so the three
     ''' text boxes are saved once typing pauses for 1000 ms rather than on every change.
@@ -684,15 +684,15 @@ Public Class PatientInfo
             m_Tmr.Enabled = False
             m_Tmr.Enabled = True
             ' The status bar is redrawn only when the text goes from empty to non-empty or back,
-            ' because only that changes which icons are drawn. n is updated even while populating,
-            ' so after loading it matches the stored text.
-            If lngth = 0 And n <> 0 Then
+            ' because only that changes which icons are drawn. previousAllergiesLength is updated
+            ' even while populating, so after loading it matches the stored text.
+            If lngth = 0 And previousAllergiesLength <> 0 Then
                 RefreshStatusBar()
-            ElseIf lngth > 0 And n = 0 Then
+            ElseIf lngth > 0 And previousAllergiesLength = 0 Then
                 RefreshStatusBar()
             End If
         End If
-        n = lngth
+        previousAllergiesLength = lngth
     End Sub
 
     Private Sub Allergies_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles Allergies.GotFocus
@@ -700,39 +700,39 @@ Public Class PatientInfo
         ' and undo act on it.
         oUndo.Control = Allergies
     End Sub
-    Dim o As Integer
+    Dim previousMedCondLength As Integer
 
     Private Sub MedCond_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles MedCond.TextChanged
         Dim lngth As Integer = Len(MedCond.Text)
         If populatingForm = False Then
             m_Tmr.Enabled = False
             m_Tmr.Enabled = True
-            If lngth = 0 And o <> 0 Then
+            If lngth = 0 And previousMedCondLength <> 0 Then
                 RefreshStatusBar()
-            ElseIf lngth > 0 And o = 0 Then
+            ElseIf lngth > 0 And previousMedCondLength = 0 Then
                 RefreshStatusBar()
             End If
         End If
-        o = lngth
+        previousMedCondLength = lngth
     End Sub
 
     Private Sub MedCond_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles MedCond.GotFocus
         oUndo.Control = MedCond
     End Sub
-    Dim p As Integer
+    Dim previousNotesLength As Integer
 
     Private Sub Notes_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Notes.TextChanged
         Dim lngth As Integer = Len(Notes.Text)
         If populatingForm = False Then
             m_Tmr.Enabled = False
             m_Tmr.Enabled = True
-            If lngth = 0 And p <> 0 Then
+            If lngth = 0 And previousNotesLength <> 0 Then
                 RefreshStatusBar()
-            ElseIf lngth > 0 And p = 0 Then
+            ElseIf lngth > 0 And previousNotesLength = 0 Then
                 RefreshStatusBar()
             End If
         End If
-        p = lngth
+        previousNotesLength = lngth
     End Sub
 
     Private Sub Notes_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles Notes.GotFocus

@@ -461,7 +461,7 @@ SkipDates:
 
     Public Sub BuildDailyStartDateList(ByVal TimesPer As Integer, ByVal StartDate As Date, ByVal BetweenTimeStart As Date, ByVal BetweenTimeEnd As Date, ByRef ExceptionStartDate As Date, ByRef StartDateListParm() As Date, ByRef HasExceptionStartDate As Boolean)
 
-        Dim ExceptionOne As Integer
+        Dim ExtraMinute As Integer
         Dim BetweenTimeEndMinutes As Integer
         Dim DailyAmount As Integer
         Dim BetweenTimeLength As Integer ' between TimeStart and end
@@ -533,12 +533,12 @@ SkipDates:
 
             If ModForDaily > 0 Then
                 ModForDaily = ModForDaily - 1
-                ExceptionOne = 1
+                ExtraMinute = 1
             Else
-                ExceptionOne = 0
+                ExtraMinute = 0
             End If
 
-            StartDateTmp = DateAdd("n", (DailyAmount + ExceptionOne), StartDateList(I - 1))
+            StartDateTmp = DateAdd("n", (DailyAmount + ExtraMinute), StartDateList(I - 1))
 
             'determine if we are a day off now
             If (DatePart("h", BetweenTimeStart) * 60 + DatePart("n", BetweenTimeStart)) > (DatePart("h", StartDateTmp) * 60 + DatePart("n", StartDateTmp)) Then

@@ -5,186 +5,185 @@ Module PoomTest
     ''' Runs BuildDailyStartDateList with different counts and time windows, then shows each
     ''' resulting list in a message box, followed by sample calendar appointments.
     ''' </summary>
-    Public Sub j()
+    Public Sub StartDateListTest()
         Dim testLongDateAppID As Long
-        Dim d3 As Date = #4/26/2003 4:00:00 PM#
+        Dim dTakeStart As Date = #4/26/2003 4:00:00 PM#
         Dim sStr As String
 
-        Dim dummyDate As Date
-        Dim dummyFlag As Boolean
+        Dim dExceptionDate As Date
+        Dim bHasException As Boolean
 
         Dim dStartDate As Date
-        Dim dTakeEndDate As Date
-        Dim dRefillEndDate As Date
+        Dim dBetweenStart As Date
+        Dim dBetweenEnd As Date
 
-        Dim RefillList() As Date
+        Dim StartDateList() As Date
 
-        Dim iPlageID As Integer
-        Dim indxRefills As Integer
+        Dim iTimesPer As Integer
+        Dim indx As Integer
 
 
-        ' The take end falls at 3 PM and the refill end at 3 AM the next day, so the window spans
-        ' midnight.
-        dTakeEndDate = #3/1/2002 3:00:00 PM#
-        dRefillEndDate = #3/2/2002 3:00:00 AM#
+        ' The window starts at 3 PM and ends at 3 AM the next day, so it spans midnight.
+        dBetweenStart = #3/1/2002 3:00:00 PM#
+        dBetweenEnd = #3/2/2002 3:00:00 AM#
 
-        iPlageID = 8
+        iTimesPer = 8
 
         ' ReDim with n gives n+1 slots (0 to n). The loop below reads only 0 to n-1, so for n = 8,
         ' eight of nine dates are shown.
-        ReDim RefillList(iPlageID)
+        ReDim StartDateList(iTimesPer)
 
-        Call BuildDailyStartDateList(iPlageID, d3, dTakeEndDate, dRefillEndDate, dummyDate, RefillList, dummyFlag)
+        Call BuildDailyStartDateList(iTimesPer, dTakeStart, dBetweenStart, dBetweenEnd, dExceptionDate, StartDateList, bHasException)
 
         ' When the flag comes back True, the returned date is listed above the others as the
         ' excepted date.
-        If (dummyFlag = True) Then
-            sStr = "Except Date: " & dummyDate & vbCr & vbCr
+        If (bHasException = True) Then
+            sStr = "Except Date: " & dExceptionDate & vbCr & vbCr
         Else
             sStr = ""
         End If
 
-        For indxRefills = 0 To iPlageID - 1
-            sStr = sStr & RefillList(indxRefills) & vbCr
+        For indx = 0 To iTimesPer - 1
+            sStr = sStr & StartDateList(indx) & vbCr
         Next
 
         Call MsgBox(sStr)
 
 
-        d3 = #4/26/2003 10:00:00 PM#
-        dTakeEndDate = #3/1/2002 7:00:00 AM#
-        dRefillEndDate = #3/1/2002 10:00:00 PM#
+        dTakeStart = #4/26/2003 10:00:00 PM#
+        dBetweenStart = #3/1/2002 7:00:00 AM#
+        dBetweenEnd = #3/1/2002 10:00:00 PM#
 
-        iPlageID = 4
+        iTimesPer = 4
 
-        ReDim RefillList(iPlageID)
+        ReDim StartDateList(iTimesPer)
 
-        Call BuildDailyStartDateList(iPlageID, d3, dTakeEndDate, dRefillEndDate, dummyDate, RefillList, dummyFlag)
+        Call BuildDailyStartDateList(iTimesPer, dTakeStart, dBetweenStart, dBetweenEnd, dExceptionDate, StartDateList, bHasException)
 
-        If (dummyFlag = True) Then
-            sStr = "Except Date: " & dummyDate & vbCr & vbCr
+        If (bHasException = True) Then
+            sStr = "Except Date: " & dExceptionDate & vbCr & vbCr
         Else
             sStr = ""
         End If
 
-        For indxRefills = 0 To iPlageID - 1
-            sStr = sStr & RefillList(indxRefills) & vbCr
+        For indx = 0 To iTimesPer - 1
+            sStr = sStr & StartDateList(indx) & vbCr
         Next
 
         Call MsgBox(sStr)
 
 
-        d3 = #4/26/2003 4:00:00 PM#
-        dTakeEndDate = #3/1/2002 3:00:00 PM#
-        dRefillEndDate = #3/2/2002 5:00:00 AM#
+        dTakeStart = #4/26/2003 4:00:00 PM#
+        dBetweenStart = #3/1/2002 3:00:00 PM#
+        dBetweenEnd = #3/2/2002 5:00:00 AM#
 
-        iPlageID = 5
+        iTimesPer = 5
 
-        ReDim RefillList(iPlageID)
+        ReDim StartDateList(iTimesPer)
 
-        Call BuildDailyStartDateList(iPlageID, d3, dTakeEndDate, dRefillEndDate, dummyDate, RefillList, dummyFlag)
+        Call BuildDailyStartDateList(iTimesPer, dTakeStart, dBetweenStart, dBetweenEnd, dExceptionDate, StartDateList, bHasException)
 
-        If (dummyFlag = True) Then
-            sStr = "Except Date: " & dummyDate & vbCr & vbCr
+        If (bHasException = True) Then
+            sStr = "Except Date: " & dExceptionDate & vbCr & vbCr
         Else
             sStr = ""
         End If
 
-        For indxRefills = 0 To iPlageID - 1
-            sStr = sStr & RefillList(indxRefills) & vbCr
+        For indx = 0 To iTimesPer - 1
+            sStr = sStr & StartDateList(indx) & vbCr
         Next
 
         Call MsgBox(sStr)
 
 
-        d3 = #4/26/2003 8:00:00 AM#
-        dTakeEndDate = #3/1/2002 8:00:00 AM#
-        dRefillEndDate = #3/2/2002 1:00:00 AM#
+        dTakeStart = #4/26/2003 8:00:00 AM#
+        dBetweenStart = #3/1/2002 8:00:00 AM#
+        dBetweenEnd = #3/2/2002 1:00:00 AM#
 
-        iPlageID = 5
+        iTimesPer = 5
 
-        ReDim RefillList(iPlageID)
+        ReDim StartDateList(iTimesPer)
 
-        Call BuildDailyStartDateList(iPlageID, d3, dTakeEndDate, dRefillEndDate, dummyDate, RefillList, dummyFlag)
+        Call BuildDailyStartDateList(iTimesPer, dTakeStart, dBetweenStart, dBetweenEnd, dExceptionDate, StartDateList, bHasException)
 
-        If (dummyFlag = True) Then
-            sStr = "Except Date: " & dummyDate & vbCr & vbCr
+        If (bHasException = True) Then
+            sStr = "Except Date: " & dExceptionDate & vbCr & vbCr
         Else
             sStr = ""
         End If
 
-        For indxRefills = 0 To iPlageID - 1
-            sStr = sStr & RefillList(indxRefills) & vbCr
+        For indx = 0 To iTimesPer - 1
+            sStr = sStr & StartDateList(indx) & vbCr
         Next
 
         Call MsgBox(sStr)
 
 
-        d3 = #4/26/2003 6:00:00 PM#
-        dTakeEndDate = #3/1/2002 1:00:00 PM#
-        dRefillEndDate = #3/1/2002 8:00:00 PM#
+        dTakeStart = #4/26/2003 6:00:00 PM#
+        dBetweenStart = #3/1/2002 1:00:00 PM#
+        dBetweenEnd = #3/1/2002 8:00:00 PM#
 
-        iPlageID = 5
+        iTimesPer = 5
 
-        ReDim RefillList(iPlageID)
+        ReDim StartDateList(iTimesPer)
 
-        Call BuildDailyStartDateList(iPlageID, d3, dTakeEndDate, dRefillEndDate, dummyDate, RefillList, dummyFlag)
+        Call BuildDailyStartDateList(iTimesPer, dTakeStart, dBetweenStart, dBetweenEnd, dExceptionDate, StartDateList, bHasException)
 
-        If (dummyFlag = True) Then
-            sStr = "Except Date: " & dummyDate & vbCr & vbCr
+        If (bHasException = True) Then
+            sStr = "Except Date: " & dExceptionDate & vbCr & vbCr
         Else
             sStr = ""
         End If
 
-        For indxRefills = 0 To iPlageID - 1
-            sStr = sStr & RefillList(indxRefills) & vbCr
+        For indx = 0 To iTimesPer - 1
+            sStr = sStr & StartDateList(indx) & vbCr
         Next
 
         Call MsgBox(sStr)
 
 
-        d3 = #4/26/2003 6:00:00 PM#
-        dTakeEndDate = #3/1/2002 6:00:00 PM#
+        dTakeStart = #4/26/2003 6:00:00 PM#
+        dBetweenStart = #3/1/2002 6:00:00 PM#
         ' Both ends fall at the same time, which checks a zero-length window with twelve dates.
-        dRefillEndDate = #3/1/2002 6:00:00 PM#
+        dBetweenEnd = #3/1/2002 6:00:00 PM#
 
-        iPlageID = 12
+        iTimesPer = 12
 
-        ReDim RefillList(iPlageID)
+        ReDim StartDateList(iTimesPer)
 
-        Call BuildDailyStartDateList(iPlageID, d3, dTakeEndDate, dRefillEndDate, dummyDate, RefillList, dummyFlag)
+        Call BuildDailyStartDateList(iTimesPer, dTakeStart, dBetweenStart, dBetweenEnd, dExceptionDate, StartDateList, bHasException)
 
-        If (dummyFlag = True) Then
-            sStr = "Except Date: " & dummyDate & vbCr & vbCr
+        If (bHasException = True) Then
+            sStr = "Except Date: " & dExceptionDate & vbCr & vbCr
         Else
             sStr = ""
         End If
 
-        For indxRefills = 0 To iPlageID - 1
-            sStr = sStr & RefillList(indxRefills) & vbCr
+        For indx = 0 To iTimesPer - 1
+            sStr = sStr & StartDateList(indx) & vbCr
         Next
 
         Call MsgBox(sStr)
 
 
-        d3 = #4/26/2003 6:00:00 PM#
-        dTakeEndDate = #3/1/2003 8:00:00 AM#
-        dRefillEndDate = #3/1/2003 8:00:00 PM#
+        dTakeStart = #4/26/2003 6:00:00 PM#
+        dBetweenStart = #3/1/2003 8:00:00 AM#
+        dBetweenEnd = #3/1/2003 8:00:00 PM#
 
-        iPlageID = 3
+        iTimesPer = 3
 
-        ReDim RefillList(iPlageID)
+        ReDim StartDateList(iTimesPer)
 
-        Call BuildDailyStartDateList(iPlageID, d3, dTakeEndDate, dRefillEndDate, dummyDate, RefillList, dummyFlag)
+        Call BuildDailyStartDateList(iTimesPer, dTakeStart, dBetweenStart, dBetweenEnd, dExceptionDate, StartDateList, bHasException)
 
-        If (dummyFlag = True) Then
-            sStr = "Except Date: " & dummyDate & vbCr & vbCr
+        If (bHasException = True) Then
+            sStr = "Except Date: " & dExceptionDate & vbCr & vbCr
         Else
             sStr = ""
         End If
 
-        For indxRefills = 0 To iPlageID - 1
-            sStr = sStr & RefillList(indxRefills) & vbCr
+        For indx = 0 To iTimesPer - 1
+            sStr = sStr & StartDateList(indx) & vbCr
         Next
 
         Call MsgBox(sStr)
@@ -192,28 +191,28 @@ Module PoomTest
 
         ' No new end dates are set, so this case reuses the 3/1/2003 8 AM and 8 PM window from the
         ' previous one.
-        d3 = #4/26/2003 6:00:00 PM#
-        iPlageID = 7
+        dTakeStart = #4/26/2003 6:00:00 PM#
+        iTimesPer = 7
 
-        ReDim RefillList(iPlageID)
+        ReDim StartDateList(iTimesPer)
 
-        Call BuildDailyStartDateList(iPlageID, d3, dTakeEndDate, dRefillEndDate, dummyDate, RefillList, dummyFlag)
+        Call BuildDailyStartDateList(iTimesPer, dTakeStart, dBetweenStart, dBetweenEnd, dExceptionDate, StartDateList, bHasException)
 
-        If (dummyFlag = True) Then
-            sStr = "Except Date: " & dummyDate & vbCr & vbCr
+        If (bHasException = True) Then
+            sStr = "Except Date: " & dExceptionDate & vbCr & vbCr
         Else
             sStr = ""
         End If
 
-        For indxRefills = 0 To iPlageID - 1
-            sStr = sStr & RefillList(indxRefills) & vbCr
+        For indx = 0 To iTimesPer - 1
+            sStr = sStr & StartDateList(indx) & vbCr
         Next
 
         Call MsgBox(sStr)
 
 
         ' Releases the array once all cases have run.
-        Erase RefillList
+        Erase StartDateList
 
         ' Testing
         testLongDateAppID = AddAppointment(appPO, "Test: non-recurring, no reminder", "PocketRx", #4/26/2003 10:00:00 AM#, dStartDate, "These are the notes: NEW POOM", False, 1, "", False, 1, 0, False)

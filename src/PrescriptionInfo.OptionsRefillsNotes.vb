@@ -260,16 +260,16 @@ Partial Public Class PrescriptionInfo
             m_Tmr.Enabled = True  ' Starts it
             ' The status bar is refreshed only when the notes go from empty to non-empty or back.
             ' Other edits leave the note flag unchanged, so they skip the refresh.
-            If (currentLength = 0 And (d <> 0)) Then
+            If (currentLength = 0 And (previousNotesLength <> 0)) Then
                 RefreshStatusBar() ' Remove Note Flag
-            ElseIf (currentLength > 0 And (d = 0)) Then
+            ElseIf (currentLength > 0 And (previousNotesLength = 0)) Then
                 RefreshStatusBar() ' Add Note Flag
             End If
         End If
 
         ' This is updated even while the form is being populated, so the first user edit is
         ' compared against the loaded text, not against zero.
-        d = currentLength
+        previousNotesLength = currentLength
 
     End Sub
 

@@ -14,7 +14,7 @@ Imports PocketRx.PoomSupport
 Partial Public Class PrescriptionInfo
     Inherits System.Windows.Forms.Form
 
-    Private d As Integer
+    Private previousNotesLength As Integer
 
     ''' <summary>
     ''' Keeps only positive ids whose appointment still exists, compacts them and writes the list
@@ -249,7 +249,7 @@ Partial Public Class PrescriptionInfo
     Private Function ValidateScheduleFields() As Boolean
 
         Dim msg As String, intCount As Integer, rtnValue As Boolean
-        Dim myAppDate As Date, startTime As Date
+        Dim rangeStart As Date, rangeEnd As Date
         Dim space As String
 
         ' rtnValue tracks only whether the start date and time are present. It gates the
@@ -337,9 +337,9 @@ Partial Public Class PrescriptionInfo
             End If
 
             If rtnValue Then
-                ' myAppDate and startTime only receive the range bounds, and those values are not
+                ' rangeStart and rangeEnd only receive the range bounds, and those values are not
                 ' used afterwards.
-                If Not AreValidTimes(lblStartDate.Text, lblStartTime.Text, lblBetweenStartTime.Text, lblBetweenEndTime.Text, myAppDate, startTime) Then
+                If Not AreValidTimes(lblStartDate.Text, lblStartTime.Text, lblBetweenStartTime.Text, lblBetweenEndTime.Text, rangeStart, rangeEnd) Then
                     If lblBetweenStartTime.Text = lblBetweenEndTime.Text Then
                         msg = msg & "     Between:" & Chr(13) & "From cannot equal To" & Chr(13)
                     Else
@@ -440,16 +440,15 @@ Partial Public Class PrescriptionInfo
                     'would they fit before start time
                     If startDateTime <= endTime.AddMinutes(-1 * remainingTime) Then
                         'Official start time will end up being between start and end time but earlier than the startdate (economical)
-                        betweenStart = endTime.AddMinutes(-1 * remainingTime).ToShortTimeString
-                        ' The names are crossed here. betweenEnd holds the proposed From time and
-                        ' betweenStart the proposed To time. In the example the proposal is
-                        ' 8:00-20:00, which is 720 minutes, an exact multiple of 240.
-                        betweenEnd = lblBetweenStartTime.Text
+                        betweenEnd = endTime.AddMinutes(-1 * remainingTime).ToShortTimeString
+                        ' In the example the proposal is 8:00-20:00, which is 720 minutes, an exact
+                        ' multiple of 240.
+                        betweenStart = lblBetweenStartTime.Text
 
                     Else
                         'Official end time will end up being between start and end time but later than the startdate (convenient)
-                        betweenStart = startDateTime.ToShortTimeString
-                        betweenEnd = startDateTime.AddMinutes(remainingTime - numMinApart).ToShortTimeString
+                        betweenEnd = startDateTime.ToShortTimeString
+                        betweenStart = startDateTime.AddMinutes(remainingTime - numMinApart).ToShortTimeString
                     End If
                 End If
             Else
@@ -458,10 +457,10 @@ Partial Public Class PrescriptionInfo
                 ' 5:00. That is 20 hours, an exact multiple of 5.
                 numMinApart = 24 * 60
                 numAppts = numMinApart / (CInt(lblEvery.Text) * 60)
-                betweenEnd = startDateTime.ToShortTimeString
+                betweenStart = startDateTime.ToShortTimeString
                 remainingTime = numMinApart Mod (CInt(lblEvery.Text) * 60) 'should give you the remaining time form the hours in interval
                 'single appt starts at startDateTime, add extra minutes to the fact
-                betweenStart = startDateTime.AddMinutes(24 * 60 - remainingTime).ToShortTimeString
+                betweenEnd = startDateTime.AddMinutes(24 * 60 - remainingTime).ToShortTimeString
             End If
 
             ' A zero remainder means the doses already fit the range evenly, so no adjustment is
@@ -473,16 +472,14 @@ Partial Public Class PrescriptionInfo
                     curSchedule = "  From: 24 hour schedule"
                 End If
                 msg = MyResizeAvoidingMsgBox("Current Schedule:" & Chr(13) & "  Every:  " & lblEvery.Text & " hour(s)" & Chr(13) & curSchedule & Chr(13) & "Proposed Adjustment:" & Chr(13) & _
-                                    "  Every:  " & lblEvery.Text & " hour(s)" & Chr(13) & "  From:  " & betweenEnd & "-" & betweenStart, MsgBoxStyle.OkCancel, "Schedule Adjustment")
+                                    "  Every:  " & lblEvery.Text & " hour(s)" & Chr(13) & "  From:  " & betweenStart & "-" & betweenEnd, MsgBoxStyle.OkCancel, "Schedule Adjustment")
                 'adjust whatever necessary and save
                 If msg = MsgBoxResult.Ok Then
                     'save values
                     populatingForm = True
                     ckScheduleAwake.Checked = True
-                    ' The crossed names are swapped back here, so From gets betweenEnd and To gets
-                    ' betweenStart.
-                    lblBetweenStartTime.Text = betweenEnd
-                    lblBetweenEndTime.Text = betweenStart
+                    lblBetweenStartTime.Text = betweenStart
+                    lblBetweenEndTime.Text = betweenEnd
                     SaveAttribute(gXML, oNode, "Between_Start_Time", lblBetweenStartTime.Text, gFileName)
                     SaveAttribute(gXML, oNode, "Between_End_Time", lblBetweenEndTime.Text, gFileName)
                     SaveAttribute(gXML, oNode, "Schedule_Awake", ckScheduleAwake.Checked, gFileName)

@@ -23,26 +23,26 @@ Module TreeSupport
     ''' so equal texts keep their order.
     ''' </summary>
     Public Sub SortTreeNodesArray(ByRef theNodes() As TreeNode)
-        Dim intFinalized As Integer = 1
-        Dim intCurrolateCount As Integer
+        Dim intSwapCount As Integer = 1
+        Dim intIndex As Integer
         Dim objTempNode As New TreeNode
 
         'Repeat until a pass makes no swaps;
         'then the array is sorted in alphabetical order.
-        Do While intFinalized > 0
-            ' intFinalized counts the swaps in one pass.
-            intFinalized = 0
-            For intCurrolateCount = 0 To UBound(theNodes) - 1
+        Do While intSwapCount > 0
+            ' intSwapCount counts the swaps in one pass.
+            intSwapCount = 0
+            For intIndex = 0 To UBound(theNodes) - 1
 
                 'This will sort strings.  Make this
                 'comparison with what ever you like
                 'to change the sort.
-                If theNodes(intCurrolateCount).Text.ToUpper > _
-                   theNodes(intCurrolateCount + 1).Text.ToUpper Then
-                    objTempNode = theNodes(intCurrolateCount)
-                    theNodes(intCurrolateCount) = theNodes(intCurrolateCount + 1)
-                    theNodes(intCurrolateCount + 1) = objTempNode
-                    intFinalized = intFinalized + 1
+                If theNodes(intIndex).Text.ToUpper > _
+                   theNodes(intIndex + 1).Text.ToUpper Then
+                    objTempNode = theNodes(intIndex)
+                    theNodes(intIndex) = theNodes(intIndex + 1)
+                    theNodes(intIndex + 1) = objTempNode
+                    intSwapCount = intSwapCount + 1
                 End If
             Next
         Loop

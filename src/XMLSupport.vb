@@ -18,18 +18,18 @@ Module XMLSupport
     End Sub
     Public Sub SaveElement(ByRef oXML As XmlDocument, ByRef oElement As XmlElement, ByVal elementName As String, ByVal newValue As String, ByVal fileName As String)
         Dim done As Boolean
-        Dim oNewElement As XmlNode
+        Dim oChildElement As XmlNode
         done = False
         ' Every child with this name is updated, not only the first. Only the value of its first
         ' child node is replaced.
-        For Each oNewElement In oElement.ChildNodes
-            If oNewElement.Name = elementName Then
-                If oNewElement.HasChildNodes Then
-                    oNewElement.ChildNodes(0).Value = newValue
+        For Each oChildElement In oElement.ChildNodes
+            If oChildElement.Name = elementName Then
+                If oChildElement.HasChildNodes Then
+                    oChildElement.ChildNodes(0).Value = newValue
                 Else
                     Dim newData As XmlNode = oXML.CreateNode(XmlNodeType.Text, "", "", "")
                     newData.Value = newValue
-                    oNewElement.AppendChild(newData)
+                    oChildElement.AppendChild(newData)
                 End If
                 done = True
             End If
@@ -78,15 +78,15 @@ Module XMLSupport
         End If
     End Sub
     Public Sub AddElement(ByRef oXML As XmlDocument, ByVal xmlFile As String, ByVal parentElementName As String, ByVal tagName As String, ByVal idName As String, ByVal idValue As String)
-        Dim elemAddOn As XmlElement
+        Dim newElement As XmlElement
         Dim aNode As XmlNode
         Dim xnl As XmlNodeList
         xnl = oXML.GetElementsByTagName(parentElementName)
         ' The new element always goes under the first parentElementName element in document order.
-        aNode = xnl.Item(0) 'add to first addOns
-        elemAddOn = oXML.CreateElement(tagName)
-        aNode.AppendChild(elemAddOn)    'can add attributes afterwards
-        addAttribute(oXML, elemAddOn.Attributes, idName, idValue)
+        aNode = xnl.Item(0)
+        newElement = oXML.CreateElement(tagName)
+        aNode.AppendChild(newElement)    'can add attributes afterwards
+        addAttribute(oXML, newElement.Attributes, idName, idValue)
         oXML.Save(xmlFile)
     End Sub
     Public Function incrementElementCount(ByRef oXML As XmlDocument, ByVal elementName As String, ByVal increment As Long) As Long
@@ -115,23 +115,22 @@ Module XMLSupport
         Dim I As Integer
         Dim n As Integer
         Dim xnl As XmlNodeList
-        ' This local Err hides the VB Err object within this function.
-        Dim Err As Boolean
+        Dim bErr As Boolean
         Dim errorCount As Integer
         Dim newName As String
         errorCount = 0
-        Err = False
+        bErr = False
         xnl = oXML.GetElementsByTagName(elementName)
         ' With no matching elements this gives an empty array and the function returns 0.
         ReDim A(xnl.Count - 1)
         For I = 0 To xnl.Count - 1
-            Err = False
+            bErr = False
             Try
                 newName = CType(xnl.Item(I).Attributes.GetNamedItem(attributeName), Xml.XmlAttribute).Value
             Catch x As Exception
-                Err = True
+                bErr = True
             End Try
-            If Err Then
+            If bErr Then
                 errorCount += 1
             Else
                 ' Failed items shift later values down, so A stays packed. For example, with five
@@ -149,25 +148,25 @@ Module XMLSupport
         Dim I As Integer
         Dim n As Integer
         Dim xnl As XmlNodeList
-        Dim Err As Boolean
+        Dim bErr As Boolean
         Dim errorCount As Integer
-        Dim newName As Integer
+        Dim newValue As Integer
         errorCount = 0
-        Err = False
+        bErr = False
         xnl = oXML.GetElementsByTagName(elementName)
         ReDim A(xnl.Count - 1)
         For I = 0 To xnl.Count - 1
-            Err = False
+            bErr = False
             Try
                 ' A value that CInt cannot convert is skipped the same way as a missing attribute.
-                newName = CInt(CType(xnl.Item(I).Attributes.GetNamedItem(attributeName), Xml.XmlAttribute).Value)
+                newValue = CInt(CType(xnl.Item(I).Attributes.GetNamedItem(attributeName), Xml.XmlAttribute).Value)
             Catch x As Exception
-                Err = True
+                bErr = True
             End Try
-            If Err Then
+            If bErr Then
                 errorCount += 1
             Else
-                A(I - errorCount) = newName
+                A(I - errorCount) = newValue
             End If
         Next
         If errorCount > 0 Then ReDim Preserve A(xnl.Count - 1 - errorCount)
@@ -179,24 +178,24 @@ Module XMLSupport
         Dim I As Integer
         Dim n As Integer
         Dim xnl As XmlNodeList
-        Dim Err As Boolean
+        Dim bErr As Boolean
         Dim errorCount As Integer
-        Dim newName As Double
+        Dim newValue As Double
         errorCount = 0
-        Err = False
+        bErr = False
         xnl = oXML.GetElementsByTagName(elementName)
         ReDim A(xnl.Count - 1)
         For I = 0 To xnl.Count - 1
-            Err = False
+            bErr = False
             Try
-                newName = CDbl(CType(xnl.Item(I).Attributes.GetNamedItem(attributeName), Xml.XmlAttribute).Value)
+                newValue = CDbl(CType(xnl.Item(I).Attributes.GetNamedItem(attributeName), Xml.XmlAttribute).Value)
             Catch x As Exception
-                Err = True
+                bErr = True
             End Try
-            If Err Then
+            If bErr Then
                 errorCount += 1
             Else
-                A(I - errorCount) = newName
+                A(I - errorCount) = newValue
             End If
         Next
         If errorCount > 0 Then ReDim Preserve A(xnl.Count - 1 - errorCount)

@@ -116,8 +116,8 @@ Public Class appAddDelList
     ''' </summary>
     Public Sub DisplayList(ByVal aXML As Object, ByVal aFile As String, ByVal aTag As String, ByVal aParent As String, ByVal aName As String)
         Dim I As Integer
-        Dim iNumOfAllergy As Integer
-        Dim aAllergy() As String
+        Dim iNumOfNames As Integer
+        Dim aNames() As String
         Dim iNode As TreeNode
         cmdAdd.Enabled = False
         cmdDelete.Enabled = False
@@ -131,12 +131,12 @@ Public Class appAddDelList
         iName = aName
         iSelectedText = ""
         ' The returned count bounds the loop, so a count of zero leaves the tree empty.
-        iNumOfAllergy = XMLSupport.getListOfNames(iXML, iTag, iName, aAllergy)
+        iNumOfNames = XMLSupport.getListOfNames(iXML, iTag, iName, aNames)
 
         TreeViewCtl1.Nodes.Clear()
         TreeViewCtl1.Visible = False
-        For I = 0 To iNumOfAllergy - 1
-            iNode = TreeViewCtl1.Nodes.Add(aAllergy(I))
+        For I = 0 To iNumOfNames - 1
+            iNode = TreeViewCtl1.Nodes.Add(aNames(I))
         Next
         TreeViewCtl1.Visible = True
 

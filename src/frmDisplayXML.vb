@@ -795,7 +795,7 @@ Public Class frmDisplayXML
 
     Private Sub DoNewPrescription()
         Dim oTreeNode As New TreeNode
-        Dim tvXMLMain As TreeNode
+        Dim tvCategoryNode As TreeNode
         Dim lPrescriptionIndex As String
 
         ' A new prescription starts as "Untitled" with today's date and the default values passed
@@ -809,14 +809,14 @@ Public Class frmDisplayXML
                 "TimesPer", "1", "1", "", _
                 gFileName, Now.ToShortTimeString, "1", "1", "week(s)")
 
-        tvXMLMain = FindTreeNode(TreeViewCtl1.Nodes(0).Nodes, TreeViewCtl1.Nodes(0).FullPath & "\Prescriptions")
+        tvCategoryNode = FindTreeNode(TreeViewCtl1.Nodes(0).Nodes, TreeViewCtl1.Nodes(0).FullPath & "\Prescriptions")
 
         oTreeNode.Text = "Untitled"
         oTreeNode.Tag = lPrescriptionIndex
         oTreeNode.ImageIndex = 4
         oTreeNode.SelectedImageIndex = 4
 
-        tvXMLMain.Nodes.Add(oTreeNode)
+        tvCategoryNode.Nodes.Add(oTreeNode)
 
         Me.TreeViewCtl1.SelectedNode = oTreeNode
 
@@ -828,7 +828,7 @@ Public Class frmDisplayXML
 
     Private Sub DoNewInsurance()
         Dim oTreeNode As New TreeNode
-        Dim tvXMLMain As TreeNode
+        Dim tvCategoryNode As TreeNode
         Dim oPolicyInfo As New InsuranceInfo
         Dim lPolicyIndex As String
 
@@ -837,14 +837,14 @@ Public Class frmDisplayXML
                 "", "", "", "", "", "", "", "", _
                 gFileName)
 
-        tvXMLMain = FindTreeNode(TreeViewCtl1.Nodes(0).Nodes, TreeViewCtl1.Nodes(0).FullPath & "\Insurance")
+        tvCategoryNode = FindTreeNode(TreeViewCtl1.Nodes(0).Nodes, TreeViewCtl1.Nodes(0).FullPath & "\Insurance")
 
         oTreeNode.Text = "Untitled"
         oTreeNode.Tag = lPolicyIndex
         oTreeNode.ImageIndex = 3
         oTreeNode.SelectedImageIndex = 3
 
-        tvXMLMain.Nodes.Add(oTreeNode)
+        tvCategoryNode.Nodes.Add(oTreeNode)
 
         Me.TreeViewCtl1.SelectedNode = oTreeNode
 
@@ -856,21 +856,21 @@ Public Class frmDisplayXML
 
     Private Sub DoNewDoctor()
         Dim oTreeNode As New TreeNode
-        Dim tvXMLMain As TreeNode
+        Dim tvCategoryNode As TreeNode
         Dim oDoctorInfo As New DoctorInfo
         Dim lDoctorIndex As String
 
         lDoctorIndex = addDoctor(gXML, "Untitled", "", "", "", "", _
                 "", "", gFileName)
 
-        tvXMLMain = FindTreeNode(TreeViewCtl1.Nodes(0).Nodes, TreeViewCtl1.Nodes(0).FullPath & "\Physicians")
+        tvCategoryNode = FindTreeNode(TreeViewCtl1.Nodes(0).Nodes, TreeViewCtl1.Nodes(0).FullPath & "\Physicians")
 
         oTreeNode.Text = "Untitled"
         oTreeNode.Tag = lDoctorIndex
         oTreeNode.ImageIndex = 5
         oTreeNode.SelectedImageIndex = 5
 
-        tvXMLMain.Nodes.Add(oTreeNode)
+        tvCategoryNode.Nodes.Add(oTreeNode)
 
         Me.TreeViewCtl1.SelectedNode = oTreeNode
 
@@ -882,20 +882,20 @@ Public Class frmDisplayXML
 
     Private Sub DoNewPharmacy()
         Dim oTreeNode As New TreeNode
-        Dim tvXMLMain As TreeNode
+        Dim tvCategoryNode As TreeNode
         Dim oPharmacyInfo As New PharmacyInfo
         Dim lPharmacyIndex As String
 
         lPharmacyIndex = addPharmacy(gXML, "Untitled", "", "", "", "", "", "", "", gFileName)
 
-        tvXMLMain = FindTreeNode(TreeViewCtl1.Nodes(0).Nodes, TreeViewCtl1.Nodes(0).FullPath & "\Pharmacies")
+        tvCategoryNode = FindTreeNode(TreeViewCtl1.Nodes(0).Nodes, TreeViewCtl1.Nodes(0).FullPath & "\Pharmacies")
 
         oTreeNode.Text = "Untitled"
         oTreeNode.Tag = lPharmacyIndex
         oTreeNode.ImageIndex = 7
         oTreeNode.SelectedImageIndex = 7
 
-        tvXMLMain.Nodes.Add(oTreeNode)
+        tvCategoryNode.Nodes.Add(oTreeNode)
 
         Me.TreeViewCtl1.SelectedNode = oTreeNode
 

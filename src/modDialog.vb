@@ -172,15 +172,15 @@ Module modDialog
                          ByRef aCboBox As ComboBox, ByRef aDatePicker As DateTimePickerControl.DateTimePicker, _
                          ByRef oldValue As String) As Boolean
 
-        Dim bRisingEdge As Boolean
+        Dim bEditDone As Boolean
         Dim bSpecialControl As Boolean
         Dim bResult As Boolean
 
         'Hide input control and set value - return TRUE if an edit is completed - FALSE if not
-        bRisingEdge = False
+        bEditDone = False
         bSpecialControl = False
         If nControlType = ED_NONE Then
-            bRisingEdge = True
+            bEditDone = True
         ElseIf nControlType = ED_TEXTBOX Then
             labelControl.Text = aTextBox.Text
             ' The entry counts as valid only if the label reads back exactly what was typed.
@@ -189,11 +189,11 @@ Module modDialog
                 aTextBox.Visible = False
                 aTextBox.Location = New Point(-100, -100)
                 oldValue = labelControl.Text
-                bRisingEdge = True
+                bEditDone = True
             Else
                 aTextBox.Text = ""
                 aTextBox.Focus()
-                bRisingEdge = False
+                bEditDone = False
             End If
         ElseIf nControlType = ED_TEXTBOX_MULTILINE Then
             nControlType = ED_NONE
@@ -201,14 +201,14 @@ Module modDialog
             bTextBox.Location = New Point(-100, -100)
             oldValue = labelControl.Text
             labelControl.Text = bTextBox.Text
-            bRisingEdge = True
+            bEditDone = True
         ElseIf nControlType = ED_COMBOBOX Then
             nControlType = ED_NONE
             aCboBox.Visible = False
             aCboBox.Location = New Point(-100, -100)
             oldValue = labelControl.Text
             labelControl.Text = aCboBox.Text
-            bRisingEdge = True
+            bEditDone = True
         ElseIf nControlType = ED_SPECIAL Then
             bSpecialControl = True
         Else
@@ -217,14 +217,14 @@ Module modDialog
             aDatePicker.Location = New Point(-100, -100)
             oldValue = labelControl.Text
             labelControl.Text = aDatePicker.Text
-            bRisingEdge = True
+            bEditDone = True
         End If
         ' Before the first edit there is no label to show again.
-        If bRisingEdge And Not labelControl Is Nothing Then
+        If bEditDone And Not labelControl Is Nothing Then
             labelControl.Visible = True
             lineControl.Visible = True
         End If
-        bResult = bRisingEdge Or bSpecialControl
+        bResult = bEditDone Or bSpecialControl
         ' Cleared in every case, including a rejected entry that keeps focus.
         gClipBoard.Control = Nothing
         Return bResult
