@@ -218,10 +218,10 @@ Public Class DoctorInfo
         ToolBar1.ImageList = MainForm.iconList
         ' Image indices follow the same button order. Undo stays disabled until UndoStatusChanged
         ' reports otherwise.
-        ToolBar1.Buttons(0).ImageIndex = 24
-        ToolBar1.Buttons(1).ImageIndex = 23
-        ToolBar1.Buttons(2).ImageIndex = 25
-        ToolBar1.Buttons(3).ImageIndex = 26
+        ToolBar1.Buttons(0).ImageIndex = ICON_INDEX_CUT
+        ToolBar1.Buttons(1).ImageIndex = ICON_INDEX_COPY
+        ToolBar1.Buttons(2).ImageIndex = ICON_INDEX_PASTE
+        ToolBar1.Buttons(3).ImageIndex = ICON_INDEX_UNDO
         ToolBar1.Buttons(3).Enabled = False
     End Sub
     Private Sub SetupStatusBar()
@@ -240,7 +240,7 @@ Public Class DoctorInfo
         StatBarLine.Visible = True
 
         ' Paint bitmaps
-        pbPocketRx.Image = MainForm.iconList.Images(6)
+        pbPocketRx.Image = MainForm.iconList.Images(ICON_INDEX_POCKETRX)
 
         ' Position and size Pocket Rx image
         pbPocketRx.Location = New Point(2, 2)
@@ -301,13 +301,13 @@ Public Class DoctorInfo
         End If
         gr = System.Drawing.Graphics.FromImage(pbStatusBar.Image)
         gr.Clear(SystemColors.Window)
-        gr.DrawImage(MainForm.iconList.Images(5), 0, 0)
+        gr.DrawImage(MainForm.iconList.Images(ICON_INDEX_DOCTORS), 0, 0)
 
         ix = 1
         If HasNotes() Then
             ' Indicators are 20 pixels apart. Slot 0 always holds image 5, and the notes image
             ' goes in slot 1 at x = 20.
-            gr.DrawImage(MainForm.iconList.Images(18), ix * 20, 0)
+            gr.DrawImage(MainForm.iconList.Images(ICON_INDEX_NOTES), ix * 20, 0)
             ix += 1
         End If
         gr.Dispose()

@@ -84,9 +84,9 @@ Module Globals
     Public Const ICON_INDEX_OPTION_OFF As Integer = 30
     Public Const ICON_INDEX_INSURANCES As Integer = 31
     Public Const ICON_INDEX_PHARMACIES As Integer = 32
-    Public Const ICON_INDEX_DOCTORSS As Integer = 33
+    Public Const ICON_INDEX_PHYSICIANS As Integer = 33
     Public Const ICON_INDEX_PRESCRIPTION_REFILLS As Integer = 34
-    Public Const ICON_INDEX_PRESCRIPTION_DIRECTRIONS As Integer = 35
+    Public Const ICON_INDEX_PRESCRIPTION_DIRECTIONS As Integer = 35
 
 
     ''' <summary>

@@ -248,10 +248,10 @@ Public Class PatientInfo
     Private Sub SetupToolbar()
 
         ToolBar1.ImageList = MainForm.iconList
-        ToolBar1.Buttons(0).ImageIndex = 24
-        ToolBar1.Buttons(1).ImageIndex = 23
-        ToolBar1.Buttons(2).ImageIndex = 25
-        ToolBar1.Buttons(3).ImageIndex = 26
+        ToolBar1.Buttons(0).ImageIndex = ICON_INDEX_CUT
+        ToolBar1.Buttons(1).ImageIndex = ICON_INDEX_COPY
+        ToolBar1.Buttons(2).ImageIndex = ICON_INDEX_PASTE
+        ToolBar1.Buttons(3).ImageIndex = ICON_INDEX_UNDO
 
     End Sub
 
@@ -270,7 +270,7 @@ Public Class PatientInfo
         StatBarLine.Y2 = StatBarLine.Y1
         StatBarLine.Visible = True
 
-        pbPocketRx.Image = MainForm.iconList.Images(6)
+        pbPocketRx.Image = MainForm.iconList.Images(ICON_INDEX_POCKETRX)
         pbPocketRx.Location = New Point(2, 2)
         pbPocketRx.Size = New Size(16, 16)
 
@@ -325,9 +325,9 @@ Public Class PatientInfo
         g.Clear(System.Drawing.SystemColors.Window)
 
         If lblSex.Text = "Female" Then
-            g.DrawImage(MainForm.iconList.Images(2), 0, 0)
+            g.DrawImage(MainForm.iconList.Images(ICON_INDEX_PATIENT_GIRL), 0, 0)
         Else
-            g.DrawImage(MainForm.iconList.Images(1), 0, 0)
+            g.DrawImage(MainForm.iconList.Images(ICON_INDEX_PATIENT_BOY), 0, 0)
         End If
 
         ' Icons are 20 pixels apart. The sex icon is at x = 0, and each present item takes the
@@ -335,15 +335,15 @@ Public Class PatientInfo
         ' land at x = 20 and x = 40.
         cnt = 1
         If HasAllergyInfo() Then
-            g.DrawImage(MainForm.iconList.Images(16), cnt * 20, 0)
+            g.DrawImage(MainForm.iconList.Images(ICON_INDEX_PATIENT_ALLERGIES), cnt * 20, 0)
             cnt = cnt + 1
         End If
         If HasMedHistInfo() Then
-            g.DrawImage(MainForm.iconList.Images(17), cnt * 20, 0)
+            g.DrawImage(MainForm.iconList.Images(ICON_INDEX_PATIENT_MEDICAL_HISTORY), cnt * 20, 0)
             cnt = cnt + 1
         End If
         If HasNotes() Then
-            g.DrawImage(MainForm.iconList.Images(18), cnt * 20, 0)
+            g.DrawImage(MainForm.iconList.Images(ICON_INDEX_NOTES), cnt * 20, 0)
             cnt = cnt + 1
         End If
         g.Dispose()

@@ -193,10 +193,10 @@ Public Class PharmacyInfo
     ''' </summary>
     Private Sub SetupToolbar()
         Me.ToolBar1.ImageList = Globals.MainForm.iconList
-        Me.ToolBar1.Buttons.Item(0).ImageIndex = 24
-        Me.ToolBar1.Buttons.Item(1).ImageIndex = 23
-        Me.ToolBar1.Buttons.Item(2).ImageIndex = 25
-        Me.ToolBar1.Buttons.Item(3).ImageIndex = 26
+        Me.ToolBar1.Buttons.Item(0).ImageIndex = ICON_INDEX_CUT
+        Me.ToolBar1.Buttons.Item(1).ImageIndex = ICON_INDEX_COPY
+        Me.ToolBar1.Buttons.Item(2).ImageIndex = ICON_INDEX_PASTE
+        Me.ToolBar1.Buttons.Item(3).ImageIndex = ICON_INDEX_UNDO
     End Sub
 
     Private Sub SetupStatusBar()
@@ -208,7 +208,7 @@ Public Class PharmacyInfo
         Me.StatBarLine.X2 = Me.StatBarFrame.Width
         Me.StatBarLine.Y1 = Me.StatBarFrame.Height - 1
         Me.StatBarLine.Y2 = Me.StatBarLine.Y1
-        Me.pbPocketRx.Image = MainForm.iconList.Images(6)
+        Me.pbPocketRx.Image = MainForm.iconList.Images(ICON_INDEX_POCKETRX)
         Me.pbPocketRx.Location = New Point(2, 2)
         Me.pbPocketRx.Size = New Size(16, 16)
         modDialog.PositionField(lblStatBarName, "n", 1, 2, 1, 0, 100)
@@ -255,12 +255,12 @@ Public Class PharmacyInfo
         ' The image is cleared to the window colour so an icon removed since the last draw does
         ' not remain.
         g.Clear(SystemColors.Window)
-        g.DrawImage(MainForm.iconList.Images(7), 0, 0)
+        g.DrawImage(MainForm.iconList.Images(ICON_INDEX_PHARMACY), 0, 0)
         idx = 1
 
         If HasNotes() Then
             ' Icons are spaced 20 px apart: the first is at x = 0 and the notes icon at x = 20.
-            g.DrawImage(MainForm.iconList.Images(18), idx * 20, 0)
+            g.DrawImage(MainForm.iconList.Images(ICON_INDEX_NOTES), idx * 20, 0)
             idx += 1
         End If
         g.Dispose()

@@ -74,7 +74,7 @@ Module PoomSupport
         End If
 
         'RecurrenceType will be 0 for none, 1 for Daily, 2 for Weekly, 3 for Monthly and 4 for Yearly
-        If RecurrenceType <> 0 Then
+        If RecurrenceType <> RECURRENCE_TYPE_NONE Then
 
             oRec = oAppt.RecurrencePattern
 

@@ -254,22 +254,22 @@ Partial Public Class PrescriptionInfo
             ' The order matters: the first two branches both give 14, and any status other than
             ' "Active" gives 9 whatever the calendar state.
             If (bInCalendar And bHasTask) And (bHasCalendarReminder Or bHasTaskReminder) Then
-                iImage = 14
+                iImage = ICON_INDEX_PRESCRIPTION_CALENDAR_TASK_BELL
             ElseIf bInCalendar And bHasTask Then
-                iImage = 14
+                iImage = ICON_INDEX_PRESCRIPTION_CALENDAR_TASK_BELL
             ElseIf bInCalendar And bHasCalendarReminder Then
-                iImage = 10
+                iImage = ICON_INDEX_PRESCRIPTION_CALENDAR_BELL
             ElseIf bHasTask And bHasTaskReminder Then
-                iImage = 12
+                iImage = ICON_INDEX_PRESCRIPTION_TASK_BELL
             ElseIf bInCalendar Then
-                iImage = 8
+                iImage = ICON_INDEX_PRESCRIPTION_CALENDAR
             ElseIf bHasTask Then
-                iImage = 11
+                iImage = ICON_INDEX_PRESCRIPTION_TASK
             Else
-                iImage = 4
+                iImage = ICON_INDEX_PRESCRIPTION
             End If
         Else
-            iImage = 9
+            iImage = ICON_INDEX_PRESCRIPTION_DISCARDED
         End If
 
         ' The image index is stored in the XML file and shown on the selected tree item, so both
@@ -285,12 +285,12 @@ Partial Public Class PrescriptionInfo
     Private Sub SetupToolbar()
         ' Setup the toolbar for image support
         ToolBar1.ImageList = MainForm.iconList
-        ToolBar1.Buttons(0).ImageIndex = 24 'Cut
-        ToolBar1.Buttons(1).ImageIndex = 23 'Copy
-        ToolBar1.Buttons(2).ImageIndex = 25 'Paste
-        ToolBar1.Buttons(3).ImageIndex = 26 'Undo
-        ToolBar1.Buttons(5).ImageIndex = 22 'Calendar Add
-        ToolBar1.Buttons(6).ImageIndex = 21 'Calendar Del
+        ToolBar1.Buttons(0).ImageIndex = ICON_INDEX_CUT
+        ToolBar1.Buttons(1).ImageIndex = ICON_INDEX_COPY
+        ToolBar1.Buttons(2).ImageIndex = ICON_INDEX_PASTE
+        ToolBar1.Buttons(3).ImageIndex = ICON_INDEX_UNDO
+        ToolBar1.Buttons(5).ImageIndex = ICON_INDEX_CALENDAR_ADD
+        ToolBar1.Buttons(6).ImageIndex = ICON_INDEX_CALENDAR_DEL
 
     End Sub
 
@@ -305,7 +305,7 @@ Partial Public Class PrescriptionInfo
         StatBarLine.Y2 = Me.StatBarLine.Y1
         StatBarLine.Visible = True
 
-        pbPocketRx.Image = MainForm.iconList.Images(6)
+        pbPocketRx.Image = MainForm.iconList.Images(ICON_INDEX_POCKETRX)
         pbPocketRx.Bounds = New Rectangle(2, 2, 16, 16)
 
         modDialog.PositionField(lblStatBarName, "n", 1, 2, 1, 0, 100)
@@ -328,7 +328,7 @@ Partial Public Class PrescriptionInfo
     End Sub
 
     Private Sub RefreshStatusBar()
-        Dim pictFunc As Graphics
+        Dim gr As Graphics
         'Reset Controls
         StatBarFrame.Visible = False
         lblStatBarName.Visible = False
@@ -353,44 +353,44 @@ Partial Public Class PrescriptionInfo
             pbStatusBar.Image = New Bitmap(pbStatusBar.Width, pbStatusBar.Height)
         End If
 
-        pictFunc = Graphics.FromImage(pbStatusBar.Image)
+        gr = Graphics.FromImage(pbStatusBar.Image)
 
-        pictFunc.Clear(SystemColors.Window)
+        gr.Clear(SystemColors.Window)
 
         If lblStatus.Text = "Active" Then
             ' These are the same iconList indices UpdatePrescriptionImage uses for active and not
             ' active.
-            pictFunc.DrawImage(MainForm.iconList.Images(4), 0, 0)  'green
+            gr.DrawImage(MainForm.iconList.Images(ICON_INDEX_PRESCRIPTION), 0, 0)  'green
         Else
-            pictFunc.DrawImage(MainForm.iconList.Images(9), 0, 0) 'red X image
+            gr.DrawImage(MainForm.iconList.Images(ICON_INDEX_PRESCRIPTION_DISCARDED), 0, 0) 'red X image
         End If
 
         Dim iCurrentLocation As Integer = 1
         If HasDirectionInfo() Then
             ' Each present item takes the next 20 pixel slot after the status icon; with no
             ' direction info, a calendar reminder is drawn at x = 20.
-            pictFunc.DrawImage(MainForm.iconList.Images(35), iCurrentLocation * 20, 0)
+            gr.DrawImage(MainForm.iconList.Images(ICON_INDEX_PRESCRIPTION_DIRECTIONS), iCurrentLocation * 20, 0)
             iCurrentLocation += 1
         End If
 
         ' A calendar reminder icon replaces the plain calendar icon; only one of the two is drawn.
         If HasCalendarReminder(appPO, oidList) Then
-            pictFunc.DrawImage(MainForm.iconList.Images(10), iCurrentLocation * 20, 0) ' alert and calendar
+            gr.DrawImage(MainForm.iconList.Images(ICON_INDEX_PRESCRIPTION_CALENDAR_BELL), iCurrentLocation * 20, 0) ' alert and calendar
             iCurrentLocation += 1
         ElseIf InCalendar(appPO, oidList) Then
-            pictFunc.DrawImage(MainForm.iconList.Images(8), iCurrentLocation * 20, 0)  'Calendar Image
+            gr.DrawImage(MainForm.iconList.Images(ICON_INDEX_PRESCRIPTION_CALENDAR), iCurrentLocation * 20, 0)  'Calendar Image
             iCurrentLocation += 1
         End If
         If HasRefillInfo() Then
-            pictFunc.DrawImage(MainForm.iconList.Images(34), iCurrentLocation * 20, 0)
+            gr.DrawImage(MainForm.iconList.Images(ICON_INDEX_PRESCRIPTION_REFILLS), iCurrentLocation * 20, 0)
             iCurrentLocation += 1
         End If
 
         If HasNotes() Then
-            pictFunc.DrawImage(MainForm.iconList.Images(18), iCurrentLocation * 20, 0)
+            gr.DrawImage(MainForm.iconList.Images(ICON_INDEX_NOTES), iCurrentLocation * 20, 0)
             iCurrentLocation += 1
         End If
-        pictFunc.Dispose()
+        gr.Dispose()
 
         If ShowStatusBar() Then
             StatBarFrame.Visible = True

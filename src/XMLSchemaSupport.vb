@@ -51,9 +51,9 @@ Module XMLSchemaSupport
         ' The test is exact and case-sensitive. Only "Female" gets Image 2, and any other value,
         ' including empty, gets 1.
         If Sex = "Female" Then
-            x = CStr(2)
+            x = CStr(ICON_INDEX_PATIENT_GIRL)
         Else
-            x = CStr(1)
+            x = CStr(ICON_INDEX_PATIENT_BOY)
         End If
         addAttribute(oXML, newNode.Attributes, "Image", x)
 
@@ -105,7 +105,7 @@ Module XMLSchemaSupport
         addAttribute(oXML, newNode.Attributes, "Fax", Fax)
         ' Image values are fixed per type in this module: Patient 1 or 2, Policy 3, Prescription
         ' 4, Doctor 5, Pharmacy 7.
-        x = CStr(5)
+        x = CStr(ICON_INDEX_DOCTORS)
         addAttribute(oXML, newNode.Attributes, "Image", x)
         AddElementWithText(oXML, newNode, "Notes", Notes)
 
@@ -175,7 +175,7 @@ Module XMLSchemaSupport
         addAttribute(oXML, newNode.Attributes, "Other", Other)
         addAttribute(oXML, newNode.Attributes, "Office_Copay", "")
 
-        x = CStr(3)
+        x = CStr(ICON_INDEX_INSURANCE)
         addAttribute(oXML, newNode.Attributes, "Image", x)
         AddElementWithText(oXML, newNode, "Notes", Notes)
 
@@ -219,7 +219,7 @@ Module XMLSchemaSupport
         addAttribute(oXML, newNode.Attributes, "Telephone", Telephone)
         addAttribute(oXML, newNode.Attributes, "Fax", Fax)
         addAttribute(oXML, newNode.Attributes, "Website", Website)
-        x = CStr(7)
+        x = CStr(ICON_INDEX_PHARMACY)
         addAttribute(oXML, newNode.Attributes, "Image", x)
         AddElementWithText(oXML, newNode, "Notes", Notes)
 
@@ -305,7 +305,7 @@ Module XMLSchemaSupport
         ' Prescription_ID, like Oid_List below, is always empty on a new prescription.
         addAttribute(oXML, newNode.Attributes, "Prescription_ID", "")
 
-        x = CStr(4)
+        x = CStr(ICON_INDEX_PRESCRIPTION)
         addAttribute(oXML, newNode.Attributes, "Image", x)
         AddElementWithText(oXML, newNode, "Notes", Notes)
         AddElementWithText(oXML, newNode, "Oid_List", "")

@@ -122,7 +122,7 @@ Public Class frmDisplayXML
         ImageCtl1.Visible = False
 
         If ShowLogo() Then
-            logoHeight = 46
+            logoHeight = LOGO_HEIGHT
             ImageCtl1.Top = Me.ClientSize.Height - logoHeight
             ImageCtl1.Left = 0
             ImageCtl1.Visible = True
@@ -308,8 +308,8 @@ Public Class frmDisplayXML
         Me.TreeViewCtl1.Visible = False
         Me.TreeViewCtl1.BeginUpdate()
 
-        oRoot.SelectedImageIndex = 6
-        oRoot.ImageIndex = 6
+        oRoot.SelectedImageIndex = ICON_INDEX_POCKETRX
+        oRoot.ImageIndex = ICON_INDEX_POCKETRX
         oRoot.Text = GetRootText()
         Me.TreeViewCtl1.Nodes.Add(oRoot)
 
@@ -691,10 +691,10 @@ Public Class frmDisplayXML
                             Dim lDuplicateImage As Integer
                             ' A copied prescription keeps icon 9 if it has it. Any other icon
                             ' becomes 4, the icon a new prescription gets in DoNewPrescription.
-                            If TreeViewCtl1.SelectedNode.ImageIndex = 9 Then
-                                lDuplicateImage = 9
+                            If TreeViewCtl1.SelectedNode.ImageIndex = ICON_INDEX_PRESCRIPTION_DISCARDED Then
+                                lDuplicateImage = ICON_INDEX_PRESCRIPTION_DISCARDED
                             Else
-                                lDuplicateImage = 4
+                                lDuplicateImage = ICON_INDEX_PRESCRIPTION
                             End If
                             tvDuplicateNode("Prescriptions", "Prescription", lDuplicateImage, gFileName, gXML, TreeViewCtl1.SelectedNode)
                         Case "Physicians"
@@ -782,8 +782,8 @@ Public Class frmDisplayXML
 
         oTreeNode.Text = "Untitled"
         oTreeNode.Tag = lPatientIndex
-        oTreeNode.ImageIndex = 1
-        oTreeNode.SelectedImageIndex = 1
+        oTreeNode.ImageIndex = ICON_INDEX_PATIENT_BOY
+        oTreeNode.SelectedImageIndex = ICON_INDEX_PATIENT_BOY
 
         tvPatientsNode.Nodes.Add(oTreeNode)
         TreeViewCtl1.SelectedNode = oTreeNode
@@ -813,8 +813,8 @@ Public Class frmDisplayXML
 
         oTreeNode.Text = "Untitled"
         oTreeNode.Tag = lPrescriptionIndex
-        oTreeNode.ImageIndex = 4
-        oTreeNode.SelectedImageIndex = 4
+        oTreeNode.ImageIndex = ICON_INDEX_PRESCRIPTION
+        oTreeNode.SelectedImageIndex = ICON_INDEX_PRESCRIPTION
 
         tvCategoryNode.Nodes.Add(oTreeNode)
 
@@ -841,8 +841,8 @@ Public Class frmDisplayXML
 
         oTreeNode.Text = "Untitled"
         oTreeNode.Tag = lPolicyIndex
-        oTreeNode.ImageIndex = 3
-        oTreeNode.SelectedImageIndex = 3
+        oTreeNode.ImageIndex = ICON_INDEX_INSURANCE
+        oTreeNode.SelectedImageIndex = ICON_INDEX_INSURANCE
 
         tvCategoryNode.Nodes.Add(oTreeNode)
 
@@ -867,8 +867,8 @@ Public Class frmDisplayXML
 
         oTreeNode.Text = "Untitled"
         oTreeNode.Tag = lDoctorIndex
-        oTreeNode.ImageIndex = 5
-        oTreeNode.SelectedImageIndex = 5
+        oTreeNode.ImageIndex = ICON_INDEX_DOCTORS
+        oTreeNode.SelectedImageIndex = ICON_INDEX_DOCTORS
 
         tvCategoryNode.Nodes.Add(oTreeNode)
 
@@ -892,8 +892,8 @@ Public Class frmDisplayXML
 
         oTreeNode.Text = "Untitled"
         oTreeNode.Tag = lPharmacyIndex
-        oTreeNode.ImageIndex = 7
-        oTreeNode.SelectedImageIndex = 7
+        oTreeNode.ImageIndex = ICON_INDEX_PHARMACY
+        oTreeNode.SelectedImageIndex = ICON_INDEX_PHARMACY
 
         tvCategoryNode.Nodes.Add(oTreeNode)
 

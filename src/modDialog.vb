@@ -246,33 +246,33 @@ Module modDialog
         End If
         If fieldType = "d" Then
             'the dropdowns, textboxes, and appointment burst buttons
-            field.Bounds = New Rectangle(83 + (fieldHorizontalPosition - 1) _
-            * CInt((136 * (100 - fieldWidthPercent)) / 100) + fieldLeftAdder _
-                + ((fieldHorizontalPosition - 1) * 7), _
+            field.Bounds = New Rectangle(FIELD_LEFT + (fieldHorizontalPosition - 1) _
+            * CInt((FIELD_WIDTH * (100 - fieldWidthPercent)) / 100) + fieldLeftAdder _
+                + ((fieldHorizontalPosition - 1) * HORIZONTAL_SPACING), _
                     (19 * (fieldVerticalPosition - 1)) + verticalAdder, _
-                        CInt(136 * fieldWidthPercent / 100) - ((fieldHorizontalPosition - 1) * 7), _
-                            16)
+                        CInt(FIELD_WIDTH * fieldWidthPercent / 100) - ((fieldHorizontalPosition - 1) * HORIZONTAL_SPACING), _
+                            FIELD_HEIGHT)
         ElseIf fieldType = "n" Then 'patient name only
             ' The name column starts at x 0 with a 7 px gap before the values, e.g. 100 percent
             ' gives Width 76.
-            field.Bounds = New Rectangle(0 + fieldLeftAdder, (19 * _
-            (fieldVerticalPosition - 1)) + verticalAdder, CInt(83 * fieldWidthPercent / 100) - 0 - 7, 16)
+            field.Bounds = New Rectangle(FIELD_NAME_LEFT + fieldLeftAdder, (19 * _
+            (fieldVerticalPosition - 1)) + verticalAdder, CInt(FIELD_LEFT * fieldWidthPercent / 100) - FIELD_NAME_LEFT - HORIZONTAL_SPACING, FIELD_HEIGHT)
         ElseIf fieldType = "l" Then 'the line above the dropdowns, textboxes, and appointment burst buttons
-            field.Left = 83 + (fieldHorizontalPosition - 1) * CInt((136 * (100 - fieldWidthPercent)) _
-                / 100) + fieldLeftAdder + ((fieldHorizontalPosition - 1) * 7)
-            field.Width = CInt(136 * fieldWidthPercent / 100) - ((fieldHorizontalPosition - 1) * 7)
+            field.Left = FIELD_LEFT + (fieldHorizontalPosition - 1) * CInt((FIELD_WIDTH * (100 - fieldWidthPercent)) _
+                / 100) + fieldLeftAdder + ((fieldHorizontalPosition - 1) * HORIZONTAL_SPACING)
+            field.Width = CInt(FIELD_WIDTH * fieldWidthPercent / 100) - ((fieldHorizontalPosition - 1) * HORIZONTAL_SPACING)
             ' Placed 16 px below the row top, along the bottom edge of a 16 px field.
-            field.Top = 19 * (fieldVerticalPosition - 1) + 16 + 0 + verticalAdder
+            field.Top = 19 * (fieldVerticalPosition - 1) + FIELD_HEIGHT + LINE_SPACING + verticalAdder
             field.Height = 1
             System.Drawing.Color.FromArgb(&H80000011)
         ElseIf fieldType = "ob" Or fieldType = "ck" Then
 
             field.Top = 19 * (fieldVerticalPosition - 1) + verticalAdder
             ' Option and check pictures start at x 43, 40 px left of the value column.
-            field.Left = 43 + (fieldHorizontalPosition - 1) * CInt((136 * (100 - fieldWidthPercent)) _
-                / 100) + fieldLeftAdder + ((fieldHorizontalPosition - 1) * 7)
-            field.Height = 16
-            field.Width = CInt(136 * fieldWidthPercent / 100) - ((fieldHorizontalPosition - 1) * 7)
+            field.Left = 43 + (fieldHorizontalPosition - 1) * CInt((FIELD_WIDTH * (100 - fieldWidthPercent)) _
+                / 100) + fieldLeftAdder + ((fieldHorizontalPosition - 1) * HORIZONTAL_SPACING)
+            field.Height = FIELD_HEIGHT
+            field.Width = CInt(FIELD_WIDTH * fieldWidthPercent / 100) - ((fieldHorizontalPosition - 1) * HORIZONTAL_SPACING)
         End If
 
     End Sub
@@ -314,10 +314,10 @@ Module modDialog
     ''' </summary>
     Sub SetOptionButton(ByRef ob As PictureBox, ByVal value As Boolean)
         If value = True Then
-            ob.Image = Globals.MainForm.iconList.Images.Item(29)
+            ob.Image = Globals.MainForm.iconList.Images.Item(ICON_INDEX_OPTION_ON)
             ob.Text = "True"
         Else
-            ob.Image = Globals.MainForm.iconList.Images.Item(30)
+            ob.Image = Globals.MainForm.iconList.Images.Item(ICON_INDEX_OPTION_OFF)
             ob.Text = "False"
         End If
     End Sub
