@@ -107,7 +107,7 @@ Module AppSupport
             ' cannot add it.
             Return "My Family Medical File"
         Else
-            Return CStr(TextNode.Attributes.GetNamedItem("Text").Value)
+            Return TextNode.Attributes.GetNamedItem("Text").Value
         End If
 
 
@@ -122,7 +122,7 @@ Module AppSupport
         TextNode = XMLSupport.GetNodeByTagAttribValue(gAppSettingsXML, "Setting", "Name", SETTING_ROOT_NAME)
 
         If Not TextNode Is Nothing Then
-            XMLSupport.SaveAttribute(gAppSettingsXML, TextNode, "Text", CStr(value), gAppSettingsFileName)
+            XMLSupport.SaveAttribute(gAppSettingsXML, TextNode, "Text", value, gAppSettingsFileName)
         End If
 
 
@@ -138,7 +138,7 @@ Module AppSupport
         If ValueNode Is Nothing Then
             Return ""
         Else
-            Return CStr(ValueNode.Attributes.GetNamedItem("Value").Value)
+            Return ValueNode.Attributes.GetNamedItem("Value").Value
         End If
 
 

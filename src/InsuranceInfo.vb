@@ -9,7 +9,6 @@ Imports System.Xml
 Imports Microsoft.WindowsCE
 Imports Microsoft.WindowsCE.Forms
 Imports OpenNETCF.WinAPI
-Imports OpenNETCF.Win32
 
 ''' <summary>
 ''' This form shows and edits one Policy element of gXML. Each field change is saved to gFileName as

@@ -2,7 +2,6 @@ Option Explicit On
 
 Imports InTheHand.PocketOutlook
 Imports System.Xml
-Imports OpenNETCF.Windows.Forms
 
 ''' <summary>
 ''' Shows and edits one patient record. Field edits are written straight back to the XML file, and
@@ -102,7 +101,6 @@ Public Class PatientInfo
     End Sub
 
     Private Sub PatientInfo_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
-        Dim oNodeEle As XmlElement
         ' The open editor is hidden before IsClosing is set and oUndo is dropped. Later resize
         ' events are then ignored, and clipboard events no longer reach this form.
         modDialog.HideControl(Me.editBox, Me.multiLineEditBox, Me.oCmbInput, Me.oDatePicker, Me.oldValue)
@@ -113,15 +111,9 @@ Public Class PatientInfo
         ' goes away. Otherwise the last second of typing would be lost.
         If m_Tmr.Enabled Then
             m_Tmr.Enabled = False
-            oNodeEle = CType(oNode, XmlElement)
-            XMLSupport.SaveElement(gXML, oNodeEle, "Notes", Me.Notes.Text, gFileName)
-            oNode = CType(oNodeEle, XmlNode)
-            oNodeEle = CType(oNode, XmlElement)
-            XMLSupport.SaveElement(gXML, oNodeEle, "Med_Condition", Me.MedCond.Text, gFileName)
-            oNode = CType(oNodeEle, XmlNode)
-            oNodeEle = CType(oNode, XmlElement)
-            XMLSupport.SaveElement(gXML, oNodeEle, "Allergies", Me.Allergies.Text, gFileName)
-            oNode = CType(oNodeEle, XmlNode)
+            XMLSupport.SaveElement(gXML, oNode, "Notes", Me.Notes.Text, gFileName)
+            XMLSupport.SaveElement(gXML, oNode, "Med_Condition", Me.MedCond.Text, gFileName)
+            XMLSupport.SaveElement(gXML, oNode, "Allergies", Me.Allergies.Text, gFileName)
         End If
         Me.InputPanel1.Enabled = False
     End Sub
@@ -554,11 +546,11 @@ Public Class PatientInfo
                 aStr = xNode.ParentNode.Name
                 Select Case aStr
                     Case "Allergies"
-                        Me.Allergies.Text = CType(xNode.Value, String)
+                        Me.Allergies.Text = xNode.Value
                     Case "Med_Condition"
-                        Me.MedCond.Text = CType(xNode.Value, String)
+                        Me.MedCond.Text = xNode.Value
                     Case "Notes"
-                        Me.Notes.Text = CType(xNode.Value, String)
+                        Me.Notes.Text = xNode.Value
                 End Select
             End If
         Next
@@ -758,17 +750,9 @@ Public Class PatientInfo
     ''' next edit restarts it.
     ''' </summary>
     Private Sub m_Tmr_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles m_Tmr.Tick
-        Dim oNodeEle As XmlElement
-
-        oNodeEle = CType(oNode, XmlElement)
-        XMLSupport.SaveElement(gXML, oNodeEle, "Notes", Me.Notes.Text, gFileName)
-        oNode = CType(oNodeEle, XmlNode)
-        oNodeEle = CType(oNode, XmlElement)
-        XMLSupport.SaveElement(gXML, oNodeEle, "Med_Condition", Me.MedCond.Text, gFileName)
-        oNode = CType(oNodeEle, XmlNode)
-        oNodeEle = CType(oNode, XmlElement)
-        XMLSupport.SaveElement(gXML, oNodeEle, "Allergies", Me.Allergies.Text, gFileName)
-        oNode = CType(oNodeEle, XmlNode)
+        XMLSupport.SaveElement(gXML, oNode, "Notes", Me.Notes.Text, gFileName)
+        XMLSupport.SaveElement(gXML, oNode, "Med_Condition", Me.MedCond.Text, gFileName)
+        XMLSupport.SaveElement(gXML, oNode, "Allergies", Me.Allergies.Text, gFileName)
         m_Tmr.Enabled = False
     End Sub
 

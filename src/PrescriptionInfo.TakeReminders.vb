@@ -1,14 +1,9 @@
 Imports Microsoft.WindowsCE.Forms
 Imports System.Xml
 Imports PocketRx.AppSupport
-Imports PocketRx.DBSupport
-Imports PocketRx.ImageSupport
 Imports PocketRx.XMLSupport
-Imports PocketRx.ErrorHandler
-Imports PocketRx.poBrowser
 Imports PocketRx.modDialog
 Imports PocketRx.Globals
-Imports HelpSupport
 Imports PocketRx.PoomSupport
 
 Partial Public Class PrescriptionInfo

@@ -3,7 +3,6 @@ Imports System.ComponentModel
 Imports System.Drawing
 Imports System.Windows.Forms
 Imports Microsoft.WindowsCE.Forms
-Imports PocketRx.Classes
 Imports System.Threading
 
 Partial Public Class PrescriptionInfo

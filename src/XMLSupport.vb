@@ -126,7 +126,7 @@ Module XMLSupport
         For I = 0 To xnl.Count - 1
             bErr = False
             Try
-                newName = CType(xnl.Item(I).Attributes.GetNamedItem(attributeName), Xml.XmlAttribute).Value
+                newName = xnl.Item(I).Attributes.GetNamedItem(attributeName).Value
             Catch x As Exception
                 bErr = True
             End Try
@@ -159,7 +159,7 @@ Module XMLSupport
             bErr = False
             Try
                 ' A value that CInt cannot convert is skipped the same way as a missing attribute.
-                newValue = CInt(CType(xnl.Item(I).Attributes.GetNamedItem(attributeName), Xml.XmlAttribute).Value)
+                newValue = CInt(xnl.Item(I).Attributes.GetNamedItem(attributeName).Value)
             Catch x As Exception
                 bErr = True
             End Try
@@ -188,7 +188,7 @@ Module XMLSupport
         For I = 0 To xnl.Count - 1
             bErr = False
             Try
-                newValue = CDbl(CType(xnl.Item(I).Attributes.GetNamedItem(attributeName), Xml.XmlAttribute).Value)
+                newValue = CDbl(xnl.Item(I).Attributes.GetNamedItem(attributeName).Value)
             Catch x As Exception
                 bErr = True
             End Try

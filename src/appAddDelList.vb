@@ -1,6 +1,5 @@
 Imports System.IO.Path
 Imports System.Reflection
-Imports OpenNETCF.Win32
 Public Class HelpEventArgs
     Public helpInfo As HelpInfo
     Public retVal As Integer

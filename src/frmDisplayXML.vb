@@ -1,4 +1,3 @@
-Imports HelpSupport
 Imports System.IO
 Imports System.Xml
 Imports System.ComponentModel

@@ -264,7 +264,6 @@ Module modDialog
             ' Placed 16 px below the row top, along the bottom edge of a 16 px field.
             field.Top = 19 * (fieldVerticalPosition - 1) + FIELD_HEIGHT + LINE_SPACING + verticalAdder
             field.Height = 1
-            System.Drawing.Color.FromArgb(&H80000011)
         ElseIf fieldType = "ob" Or fieldType = "ck" Then
 
             field.Top = 19 * (fieldVerticalPosition - 1) + verticalAdder
