@@ -4,7 +4,6 @@ Partial Public Class PrescriptionInfo
     Inherits System.Windows.Forms.Form
 
 
-    'UPGRADE_INFO (#0101): An event obAlways.GotFocus was added. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="A9CE310F-819D-42C1-AF49-ED781FA180F4"'
     Private Sub obAlways_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles obAlways.Click
 
         Dim oldForFlag As Boolean
@@ -49,7 +48,6 @@ Partial Public Class PrescriptionInfo
         End If
     End Sub
 
-    'UPGRADE_INFO (#0101): An event obUntil.GotFocus was added. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="A9CE310F-819D-42C1-AF49-ED781FA180F4"'
     Private Sub obUntil_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles obUntil.Click
 
         Dim oldForFlag As Boolean
@@ -85,7 +83,6 @@ Partial Public Class PrescriptionInfo
         End If
     End Sub
 
-    'UPGRADE_INFO (#0101): An event obTimesPer.GotFocus was added. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="A9CE310F-819D-42C1-AF49-ED781FA180F4"'
     Private Sub obTimesPer_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles obTimesPer.Click
 
         Dim oldTimesPerFlag As Boolean
@@ -119,7 +116,6 @@ Partial Public Class PrescriptionInfo
         End If
     End Sub
 
-    'UPGRADE_INFO (#0101): An event obEvery.GotFocus was added. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="A9CE310F-819D-42C1-AF49-ED781FA180F4"'
     Private Sub obEvery_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles obEvery.Click
 
         Dim oldTimesPerFlag As Boolean
@@ -149,7 +145,6 @@ Partial Public Class PrescriptionInfo
         End If
     End Sub
 
-    'UPGRADE_INFO (#0101): An event lblRefills.TextChanged was added. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="A9CE310F-819D-42C1-AF49-ED781FA180F4"'
     Private Sub lblRefills_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lblRefills.TextChanged
         ' Skipped during population, so displaying a loaded value does not write it back.
         If populatingForm Then Exit Sub
@@ -161,14 +156,12 @@ Partial Public Class PrescriptionInfo
         Exit Sub
     End Sub
 
-    'UPGRADE_INFO (#0101): An event lblRefills.GotFocus was added. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="A9CE310F-819D-42C1-AF49-ED781FA180F4"'
     Private Sub lblRefills_GotFocus(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lblRefills.GotFocus
         ' An edit box is laid over the label and tied to its line, so the label is edited in
         ' place.
         PositionEditControl(editBox, lblRefills, lnRefills)
     End Sub
 
-    'UPGRADE_INFO (#0101): An event lblRefillReminder.TextChanged was added. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="A9CE310F-819D-42C1-AF49-ED781FA180F4"'
     Private Sub lblRefillReminder_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lblRefillReminder.TextChanged
         If populatingForm Then Exit Sub
 
@@ -177,14 +170,12 @@ Partial Public Class PrescriptionInfo
         Exit Sub
     End Sub
 
-    'UPGRADE_INFO (#0101): An event lblRefillReminder.GotFocus was added. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="A9CE310F-819D-42C1-AF49-ED781FA180F4"'
     Private Sub lblRefillReminder_GotFocus(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lblRefillReminder.GotFocus
         ' Date fields get the date picker overlay instead of the text box.
         PositionDatePickerControl(oDatePicker, lblRefillReminder, lnRefillReminder)
     End Sub
 
 
-    'UPGRADE_INFO (#0101): An event lblRefillBy.TextChanged was added. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="A9CE310F-819D-42C1-AF49-ED781FA180F4"'
     Private Sub lblRefillBy_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lblRefillBy.TextChanged
         If populatingForm Then Exit Sub
 
@@ -193,13 +184,11 @@ Partial Public Class PrescriptionInfo
         Exit Sub
     End Sub
 
-    'UPGRADE_INFO (#0101): An event lblRefillBy.GotFocus was added. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="A9CE310F-819D-42C1-AF49-ED781FA180F4"'
     Private Sub lblRefillBy_GotFocus(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lblRefillBy.GotFocus
         PositionDatePickerControl(oDatePicker, lblRefillBy, lnRefillBy)
     End Sub
 
 
-    'UPGRADE_INFO (#0101): An event lblPrescriptionID.TextChanged was added. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="A9CE310F-819D-42C1-AF49-ED781FA180F4"'
     Private Sub lblPrescriptionID_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lblPrescriptionID.TextChanged
         If populatingForm Then Exit Sub
 
@@ -208,13 +197,11 @@ Partial Public Class PrescriptionInfo
         Exit Sub
     End Sub
 
-    'UPGRADE_INFO (#0101): An event lblPrescriptionID.GotFocus was added. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="A9CE310F-819D-42C1-AF49-ED781FA180F4"'
     Private Sub lblPrescriptionID_GotFocus(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lblPrescriptionID.GotFocus
         PositionEditControl(editBox, lblPrescriptionID, lnPrescriptionID)
     End Sub
 
 
-    'UPGRADE_INFO (#0101): An event lblOriginDate.TextChanged was added. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="A9CE310F-819D-42C1-AF49-ED781FA180F4"'
     Private Sub lblOriginDate_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lblOriginDate.TextChanged
         If populatingForm Then Exit Sub
 
@@ -223,13 +210,11 @@ Partial Public Class PrescriptionInfo
         Exit Sub
     End Sub
 
-    'UPGRADE_INFO (#0101): An event lblOriginDate.GotFocus was added. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="A9CE310F-819D-42C1-AF49-ED781FA180F4"'
     Private Sub lblOriginDate_GotFocus(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lblOriginDate.GotFocus
         PositionDatePickerControl(oDatePicker, lblOriginDate, lnOriginDate)
     End Sub
 
 
-    'UPGRADE_INFO (#0101): An event lblDateFilled.TextChanged was added. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="A9CE310F-819D-42C1-AF49-ED781FA180F4"'
     Private Sub lblDateFilled_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lblDateFilled.TextChanged
         If populatingForm Then Exit Sub
 
@@ -238,13 +223,10 @@ Partial Public Class PrescriptionInfo
         Exit Sub
     End Sub
 
-    'UPGRADE_INFO (#0101): An event lblDateFilled.GotFocus was added. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="A9CE310F-819D-42C1-AF49-ED781FA180F4"'
     Private Sub lblDateFilled_GotFocus(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lblDateFilled.GotFocus
         PositionDatePickerControl(oDatePicker, lblDateFilled, lnDateFilled)
     End Sub
 
-    'UPGRADE_WARNING (#2004): Event Notes.TextChanged may fire when form is initialized. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="88B12AE1-6DE0-48A0-86F1-60C0686C026A"'
-    'UPGRADE_INFO (#0101): An event Notes.TextChanged was added. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="A9CE310F-819D-42C1-AF49-ED781FA180F4"'
     Private Sub Notes_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Notes.TextChanged
 
         ' Requires a Statusbar refresh?
@@ -273,13 +255,11 @@ Partial Public Class PrescriptionInfo
 
     End Sub
 
-    'UPGRADE_INFO (#0101): An event Notes.GotFocus was added. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="A9CE310F-819D-42C1-AF49-ED781FA180F4"'
     Private Sub Notes_GotFocus(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Notes.GotFocus
         ' Points the undo buffer at Notes, so undo acts on the control being edited.
         oUndo.Control = Me.Notes
     End Sub
 
-    'UPGRADE_INFO (#0101): An event oCmbInput2.TextChanged was added. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="A9CE310F-819D-42C1-AF49-ED781FA180F4"'
     Private Sub oCmbInput2_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles oCmbInput2.SelectedIndexChanged
 
         ' Choosing the "..." entry swaps the combo for a free-text box over the same spot, for a
@@ -290,17 +270,12 @@ Partial Public Class PrescriptionInfo
 
     End Sub
 
-    'UPGRADE_INFO (#0101): An event Frame1.MouseUp was added. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="A9CE310F-819D-42C1-AF49-ED781FA180F4"'
     Private Sub Frame1_MouseUp(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Frame1.MouseUp
         ' Any pending overlay edit is closed first, then focus goes to the child control under the
         ' tap. The first child whose bounds contain the point wins.
         HideControl(editBox, multiLineEditBox, oCmbInput, oDatePicker, oldValue)
         Dim oControl As Control
-        'UPGRADE_INFO (#0401): Drag method was not upgraded. Click for more: 'ms-help://MS.VSCC.v90/dv_ToolingTips/local/redirect.htm?keyword="B71AE442-144C-447D-B740-7D786BCFE071"'
 
-        'UPGRADE_NOTE (#1000): Code was moved from frmPrescriptionInfo.lblRefills_DragOver to here. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="04AF2503-7293-47C6-9EDB-AA277C4AC232"'
-        'UPGRADE_NOTE (#2004): The DragOver event may not fire after the controls on the form are moved to the displayed position. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="88B12AE1-6DE0-48A0-86F1-60C0686C026A"'
-        'UPGRADE_NOTE (#2003): The 'State' argument for the DragOver event has been reversed. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="CCA23FE9-A55F-416D-88A6-046331AECFB5"'
         For Each oControl In Frame1.Controls
             With oControl.Bounds
                 ' e.X and e.Y are relative to the frame, the same space as the child Bounds, so no
@@ -312,17 +287,11 @@ Partial Public Class PrescriptionInfo
             End With
         Next oControl
 
-        'UPGRADE_NOTE (#2002): Warning issued for method frmPrescriptionInfo.lblRefills_Validating. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="06BD4AC4-21B1-43B6-8214-C1D2CF617FB4"'
     End Sub
 
-    'UPGRADE_INFO (#0101): An event Frame2.MouseUp was added. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="A9CE310F-819D-42C1-AF49-ED781FA180F4"'
     Private Sub Frame2_MouseUp(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Frame2.MouseUp
         Dim oControl As Control
-        'UPGRADE_INFO (#0401): Drag method was not upgraded. Click for more: 'ms-help://MS.VSCC.v90/dv_ToolingTips/local/redirect.htm?keyword="B71AE442-144C-447D-B740-7D786BCFE071"'
 
-        'UPGRADE_NOTE (#1000): Code was moved from frmPrescriptionInfo.obcKeepChartCurrent_DragOver to here. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="04AF2503-7293-47C6-9EDB-AA277C4AC232"'
-        'UPGRADE_NOTE (#2004): The DragOver event may not fire after the controls on the form are moved to the displayed position. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="88B12AE1-6DE0-48A0-86F1-60C0686C026A"'
-        'UPGRADE_NOTE (#2003): The 'State' argument for the DragOver event has been reversed. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="CCA23FE9-A55F-416D-88A6-046331AECFB5"'
         If HideControl(editBox, multiLineEditBox, oCmbInput, oDatePicker, oldValue) = True Then
             For Each oControl In Frame2.Controls
                 With oControl.Bounds
@@ -334,18 +303,12 @@ Partial Public Class PrescriptionInfo
             Next oControl
         End If
 
-        'UPGRADE_NOTE (#2002): Warning issued for method frmPrescriptionInfo.obcKeepChartCurrent_Validating. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="06BD4AC4-21B1-43B6-8214-C1D2CF617FB4"'
     End Sub
 
-    'UPGRADE_INFO (#0101): An event Frame3.MouseUp was added. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="A9CE310F-819D-42C1-AF49-ED781FA180F4"'
     Private Sub Frame3_MouseUp(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Frame3.MouseUp
         HideControl(editBox, multiLineEditBox, oCmbInput, oDatePicker, oldValue)
         Dim oControl As Control
-        'UPGRADE_INFO (#0401): Drag method was not upgraded. Click for more: 'ms-help://MS.VSCC.v90/dv_ToolingTips/local/redirect.htm?keyword="B71AE442-144C-447D-B740-7D786BCFE071"'
 
-        'UPGRADE_NOTE (#1000): Code was moved from frmPrescriptionInfo.obUnknown_DragOver to here. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="04AF2503-7293-47C6-9EDB-AA277C4AC232"'
-        'UPGRADE_NOTE (#2004): The DragOver event may not fire after the controls on the form are moved to the displayed position. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="88B12AE1-6DE0-48A0-86F1-60C0686C026A"'
-        'UPGRADE_NOTE (#2003): The 'State' argument for the DragOver event has been reversed. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="CCA23FE9-A55F-416D-88A6-046331AECFB5"'
         For Each oControl In Frame3.Controls
             With oControl.Bounds
                 If .Contains(e.X, e.Y) Then
@@ -355,10 +318,8 @@ Partial Public Class PrescriptionInfo
             End With
         Next oControl
 
-        'UPGRADE_NOTE (#2002): Warning issued for method frmPrescriptionInfo.obUnknown_Validating. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="06BD4AC4-21B1-43B6-8214-C1D2CF617FB4"'
     End Sub
 
-    'UPGRADE_INFO (#0101): An event m_Tmr.Tick was added. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="A9CE310F-819D-42C1-AF49-ED781FA180F4"'
     Private Sub m_Tmr_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles m_Tmr.Tick
         ' This runs once per pause in typing. The notes go to the XML file first, and are then
         ' copied to every calendar appointment in oidList, but only if those appointments are
