@@ -305,7 +305,7 @@ Public Class DoctorInfo
 
         ix = 1
         If HasNotes() Then
-            ' Indicators are 20 pixels apart. Slot 0 always holds image 5, and the notes image
+            ' Indicators are 20 pixels apart. Slot 0 always holds the doctor icon, and the notes icon
             ' goes in slot 1 at x = 20.
             gr.DrawImage(MainForm.iconList.Images(ICON_INDEX_NOTES), ix * 20, 0)
             ix += 1

@@ -2,10 +2,6 @@ Imports System.Xml
 Partial Public Class PrescriptionInfo
     Inherits System.Windows.Forms.Form
 
-#Region " Windows Form Designer generated code "
-
-#End Region
-
     ''' <summary>
     ''' The shared gClipBoard undo object and the frame 1 controls are the defaults; tab changes
     ''' retarget the edit references.

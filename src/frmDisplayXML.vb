@@ -688,8 +688,8 @@ Public Class frmDisplayXML
                             tvDuplicateNode("Insurance", "Policy", TreeViewCtl1.SelectedNode.ImageIndex, gFileName, gXML, TreeViewCtl1.SelectedNode)
                         Case "Prescriptions"
                             Dim lDuplicateImage As Integer
-                            ' A copied prescription keeps icon 9 if it has it. Any other icon
-                            ' becomes 4, the icon a new prescription gets in DoNewPrescription.
+                            ' A copied prescription keeps the discarded icon if it has it. Any other
+                            ' icon becomes the one a new prescription gets in DoNewPrescription.
                             If TreeViewCtl1.SelectedNode.ImageIndex = ICON_INDEX_PRESCRIPTION_DISCARDED Then
                                 lDuplicateImage = ICON_INDEX_PRESCRIPTION_DISCARDED
                             Else

@@ -309,7 +309,7 @@ Module modDialog
 
     ''' <summary>
     ''' The state is kept in Text as "True" or "False" so OptionButtonSelected can read it back;
-    ''' images 29 and 30 show it.
+    ''' the option on and off icons show it.
     ''' </summary>
     Sub SetOptionButton(ByRef ob As PictureBox, ByVal value As Boolean)
         If value = True Then
