@@ -241,7 +241,6 @@ Module XMLSupport
         Return oElement
     End Function
     Public Function GetNodeByTag(ByRef oXML As XmlDocument, ByVal tag As String) As XmlNode
-        Dim found As Boolean = False
         Dim oNodes As XmlNodeList
         oNodes = oXML.GetElementsByTagName(tag)
         Dim oElement As XmlNode

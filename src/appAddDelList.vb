@@ -117,7 +117,6 @@ Public Class appAddDelList
         Dim I As Integer
         Dim iNumOfNames As Integer
         Dim aNames() As String
-        Dim iNode As TreeNode
         cmdAdd.Enabled = False
         cmdDelete.Enabled = False
 
@@ -135,7 +134,7 @@ Public Class appAddDelList
         TreeViewCtl1.Nodes.Clear()
         TreeViewCtl1.Visible = False
         For I = 0 To iNumOfNames - 1
-            iNode = TreeViewCtl1.Nodes.Add(aNames(I))
+            TreeViewCtl1.Nodes.Add(aNames(I))
         Next
         TreeViewCtl1.Visible = True
 
