@@ -215,17 +215,17 @@ Module PoomTest
         Erase StartDateList
 
         ' Testing
-        testLongDateAppID = AddAppointment(appPO, "Test: non-recurring, no reminder", "PocketRx", #4/26/2003 10:00:00 AM#, dStartDate, "These are the notes: NEW POOM", False, 1, "", False, 1, 0, False)
+        testLongDateAppID = AddAppointment(appPO, "Test: non-recurring, no reminder", "PocketRx", #4/26/2003 10:00:00 AM#, dStartDate, "These are the notes: NEW POOM", RECURRENCE_TYPE_NONE, 1, "", False, 1, 0, False)
 
-        testLongDateAppID = AddAppointment(appPO, "Test: non-recurring, reminder at 11:00AM", "PocketRx", #4/26/2003 11:00:00 AM#, dStartDate, "These are the notes: NEW POOM", False, 1, "", True, 1, 0, False)
+        testLongDateAppID = AddAppointment(appPO, "Test: non-recurring, reminder at 11:00AM", "PocketRx", #4/26/2003 11:00:00 AM#, dStartDate, "These are the notes: NEW POOM", RECURRENCE_TYPE_NONE, 1, "", True, 1, 0, False)
 
-        testLongDateAppID = AddAppointment(appPO, "New Test: recurring, reminder at 6:00PM, no end date", "PocketRx", #4/26/2003 6:00:00 PM#, dStartDate, "These are the notes: NEW POOM", 2, 1, "", True, 1, 0, False)
+        testLongDateAppID = AddAppointment(appPO, "New Test: recurring, reminder at 6:00PM, no end date", "PocketRx", #4/26/2003 6:00:00 PM#, dStartDate, "These are the notes: NEW POOM", RECURRENCE_TYPE_WEEKLY, 1, "", True, 1, 0, False)
 
-        testLongDateAppID = AddAppointment(appPO, "New Test: recurrs monthly, reminder at 7:00PM, no end date", "PocketRx", #4/26/2003 7:00:00 PM#, dStartDate, "These are the notes: NEW POOM", 3, 1, "", True, 1, 0, False)
+        testLongDateAppID = AddAppointment(appPO, "New Test: recurrs monthly, reminder at 7:00PM, no end date", "PocketRx", #4/26/2003 7:00:00 PM#, dStartDate, "These are the notes: NEW POOM", RECURRENCE_TYPE_MONTHLY, 1, "", True, 1, 0, False)
 
-        testLongDateAppID = AddAppointment(appPO, "New Test: recurrs ever other month, reminder at 8:00PM, no end date", "PocketRx", #4/26/2003 8:00:00 PM#, dStartDate, "These are the notes: NEW POOM", 3, 1, "", True, 2, 0, False)
+        testLongDateAppID = AddAppointment(appPO, "New Test: recurrs ever other month, reminder at 8:00PM, no end date", "PocketRx", #4/26/2003 8:00:00 PM#, dStartDate, "These are the notes: NEW POOM", RECURRENCE_TYPE_MONTHLY, 1, "", True, 2, 0, False)
 
-        testLongDateAppID = AddAppointment(appPO, "New Test: recurrs ever April, reminder at 9:00PM, no end date", "PocketRx", #4/26/2003 9:00:00 PM#, dStartDate, "These are the notes: NEW POOM", 4, 1, "", True, 0, 0, False)
+        testLongDateAppID = AddAppointment(appPO, "New Test: recurrs ever April, reminder at 9:00PM, no end date", "PocketRx", #4/26/2003 9:00:00 PM#, dStartDate, "These are the notes: NEW POOM", RECURRENCE_TYPE_YEARLY, 1, "", True, 0, 0, False)
     End Sub
 
     Public Sub EndDateTest()
@@ -257,6 +257,6 @@ Module PoomTest
         ' "Always" and "TimesPer" are the same strings the form saves for How_Long_Type and
         ' How_Often_Type. The count 3 per "day" runs between 8 AM and 8 PM, and the IDs are
         ' returned in testLongDateAppList.
-        Call AddTakeAppointments(appPO, "TEST MED", "1", "Tablet(s)", CStr(3), "day", "", "", "", "", #8/4/2003 1:02:00 PM#, #8/4/2003 1:02:00 PM#, "Always", "TimesPer", "PocketRx", "These are the notes!", True, #8:00:00 AM#, #8:00:00 PM#, "Pat Sample", testLongDateAppList)
+        Call AddTakeAppointments(appPO, "TEST MED", "1", "Tablet(s)", "3", "day", "", "", "", "", #8/4/2003 1:02:00 PM#, #8/4/2003 1:02:00 PM#, "Always", "TimesPer", "PocketRx", "These are the notes!", True, #8:00:00 AM#, #8:00:00 PM#, "Pat Sample", testLongDateAppList)
     End Sub
 End Module
